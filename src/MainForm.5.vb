@@ -127,10 +127,10 @@ Partial Public Class MainForm
         ' Reverses the byte pairs of the hex text, and the StrReverse below reverses the
         ' characters again. &H61626364 therefore becomes "dcba" and then "abcd", with the high
         ' byte first.
-        For x = 1 To 8 Step 2
+        For x As Integer = 1 To 8 Step 2
             newString = Mid(tmpString, x, 2) & newString
         Next
-        For x = 1 To 8 Step 2
+        For x As Integer = 1 To 8 Step 2
             ConvertToString &= Chr(Val("&H" & Mid(newString, x, 2)))
         Next
         ConvertToString = StrReverse(ConvertToString)
@@ -368,7 +368,7 @@ Partial Public Class MainForm
         curFileStream = Nothing
     End Function
 
-    Function SetOption(ByVal valName As String, ByVal val) As Boolean
+    Function SetOption(ByVal valName As String, ByVal val As Object) As Boolean
         Dim i As Integer, q As Integer
         For i = 0 To plugin_struct.Length - 1
             For q = 0 To plugin_struct(i).values.Length - 1
@@ -389,7 +389,7 @@ Partial Public Class MainForm
         Next
     End Function
 
-    Function SetValue(ByVal valName As String, ByVal val) As Boolean
+    Function SetValue(ByVal valName As String, ByVal val As Object) As Boolean
         For i As Integer = 0 To plugin_struct.Length - 1
             For q As Integer = 0 To plugin_struct(i).values.Length - 1
                 If plugin_struct(i).values(q).name.Replace(" ", "") = valName.Replace(" ", "") Then
