@@ -114,7 +114,8 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' Only the view and mapSelection are reset. No other HaloMap state is touched here.
+    ''' Only the view, mapSelection and a pending reload are reset. No other HaloMap state is
+    ''' touched here.
     ''' </summary>
     Public Sub CloseMap()
         StatusLabel.Text = "Status: Closing Map"
@@ -138,6 +139,7 @@ Partial Public Class MainForm
         rtbHex.Clear()
         rtbUnicode.Clear()
 
+        reloaded = False
         HaloMap.mapSelection = ""
         Me.Text = ProgName
         StatusLabel.Text = "Status:"

@@ -57,10 +57,13 @@ Public Class MapJobTests
     Public Sub CloseMapClearsEverything(ByVal version As Integer)
         OpenMap(version)
         SelectTag(TestMap.Weapon)
+        form.Button5.PerformClick()
         form.ToolStripMenuItem1.PerformClick()
         Assert.That(form.Text, [Is].EqualTo("Project X - v0.3b0.2 - SampleAuthor"))
         Assert.That(form.treTagInfo.Nodes.Count + form.cmbTagClass.Items.Count + form.lstDependencies.Items.Count, [Is].EqualTo(0))
         Assert.That(form.lblInternalName.Text & form.txtFilePath.Text & form.rtbHex.Text, [Is].Empty)
+        form.OpenMapToolStripMenuItem.PerformClick()
+        Assert.That(captions.Last(), [Is].EqualTo("Select a Halo map to open"))
     End Sub
 
     <TestCase(8), TestCase(7)>
