@@ -198,10 +198,12 @@ Partial Public Class MainForm
     Public Function ReadString(ByRef br As BinaryReader, ByVal size As Long) As String
         Dim i As Long = 0
         Dim c As Char() = New Char(size) {}
-        While br.ReadChar() = c(i)
+        While i < size
+            c(i) = br.ReadChar()
+            If c(i) = vbNullChar Then Exit While
             i += 1
         End While
-        ReadString = New String(c)
+        ReadString = New String(c, 0, i)
     End Function
 
     Public Function ReadUnicodeString(ByRef br As BinaryReader, ByVal size As Long) As String

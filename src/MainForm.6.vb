@@ -12,89 +12,92 @@ Partial Public Class MainForm
         ' Open the file for writing
         Dim fs As FileStream = New FileStream(HaloMap.mapSelection, FileMode.Open)
         br = New BinaryWriter(fs)
+        Try
 
-        Dim startOffset
-        Dim curTagClass
-        ' If more than one value has this name, the last one wins; the same holds for the class
-        ' lookup below.
-        For i = 0 To plugin_struct(0).values.Length - 1
-            If plugin_struct(0).values(i).name = type Then
-                startOffset = plugin_struct(0).values(i).data
-            End If
-        Next
+            Dim startOffset
+            Dim curTagClass
+            ' If more than one value has this name, the last one wins; the same holds for the class
+            ' lookup below.
+            For i = 0 To plugin_struct(0).values.Length - 1
+                If plugin_struct(0).values(i).name = type Then
+                    startOffset = plugin_struct(0).values(i).data
+                End If
+            Next
 
-        For i = 0 To plugin_struct.Length - 1
-            If plugin_struct(i).name = type Then
-                curTagClass = i
-            End If
-        Next
+            For i = 0 To plugin_struct.Length - 1
+                If plugin_struct(i).name = type Then
+                    curTagClass = i
+                End If
+            Next
 
-        ' The stored value is a memory pointer; taking off mapMagic gives the file offset.
-        startOffset = startOffset - HaloMap.mapMagic
+            ' The stored value is a memory pointer; taking off mapMagic gives the file offset.
+            startOffset = startOffset - HaloMap.mapMagic
 
-        ' Records sit back to back, so with a 0x20-byte record, num = 3 starts 96 bytes past the
-        ' block start and num = 0 is the block start itself.
-        startOffset = startOffset + (num * plugin_struct(curTagClass).size)
+            ' Records sit back to back, so with a 0x20-byte record, num = 3 starts 96 bytes past the
+            ' block start and num = 0 is the block start itself.
+            startOffset = startOffset + (num * plugin_struct(curTagClass).size)
 
-        Dim j As Integer
+            Dim j As Integer
 
-        For i = 0 To plugin_struct(curTagClass).values.Length - 1
-            br.BaseStream.Seek(startOffset + CInt(plugin_struct(curTagClass).values(i).offset), SeekOrigin.Begin)
+            For i = 0 To plugin_struct(curTagClass).values.Length - 1
+                br.BaseStream.Seek(startOffset + CInt(plugin_struct(curTagClass).values(i).offset), SeekOrigin.Begin)
 
-            Select Case plugin_struct(curTagClass).values(i).type
-                Case "float"
-                    Dim data_Float As Single = plugin_struct(curTagClass).values(i).data
-                    br.Write(data_Float)
+                Select Case plugin_struct(curTagClass).values(i).type
+                    Case "float"
+                        Dim data_Float As Single = plugin_struct(curTagClass).values(i).data
+                        br.Write(data_Float)
 
-                Case "string32"
-                    Dim data_byte As Byte = 0
+                    Case "string32"
+                        Dim data_byte As Byte = 0
 
-                    ' Positions past the end of the value are written as zero bytes, filling out
-                    ' the fixed 32-position field.
-                    For j = 0 To 31
-                        If j >= plugin_struct(curTagClass).values(i).data.Length OrElse plugin_struct(curTagClass).values(i).data.Chars(j) Is Nothing Then
-                            br.Write(data_byte)
-                        Else
-                            br.Write(plugin_struct(curTagClass).values(i).data.Chars(j))
-                        End If
-                    Next
+                        ' Positions past the end of the value are written as zero bytes, filling out
+                        ' the fixed 32-position field.
+                        For j = 0 To 31
+                            If j >= plugin_struct(curTagClass).values(i).data.Length OrElse plugin_struct(curTagClass).values(i).data.Chars(j) Is Nothing Then
+                                br.Write(data_byte)
+                            Else
+                                br.Write(plugin_struct(curTagClass).values(i).data.Chars(j))
+                            End If
+                        Next
 
-                Case "string256"
-                    Dim data_byte As Byte = 0
+                    Case "string256"
+                        Dim data_byte As Byte = 0
 
-                    For j = 0 To 255
-                        If j >= plugin_struct(curTagClass).values(i).data.Length OrElse plugin_struct(curTagClass).values(i).data.Chars(j) Is Nothing Then
-                            br.Write(data_byte)
-                        Else
-                            br.Write(plugin_struct(curTagClass).values(i).data.Chars(j))
-                        End If
-                    Next
+                        For j = 0 To 255
+                            If j >= plugin_struct(curTagClass).values(i).data.Length OrElse plugin_struct(curTagClass).values(i).data.Chars(j) Is Nothing Then
+                                br.Write(data_byte)
+                            Else
+                                br.Write(plugin_struct(curTagClass).values(i).data.Chars(j))
+                            End If
+                        Next
 
-                Case "unicode64"
-                    WriteUnicodeString(br, plugin_struct(curTagClass).values(i).data, 32)
+                    Case "unicode64"
+                        WriteUnicodeString(br, plugin_struct(curTagClass).values(i).data, 32)
 
-                Case "unicode256"
-                    WriteUnicodeString(br, plugin_struct(curTagClass).values(i).data, 128)
+                    Case "unicode256"
+                        WriteUnicodeString(br, plugin_struct(curTagClass).values(i).data, 128)
 
-                Case "id32", "integer"
-                    Dim data_int As Integer = plugin_struct(curTagClass).values(i).data
-                    br.Write(data_int)
+                    Case "id32", "integer"
+                        Dim data_int As Integer = plugin_struct(curTagClass).values(i).data
+                        br.Write(data_int)
 
-                Case "short", "id16"
-                    Dim data_short As Short = plugin_struct(curTagClass).values(i).data
-                    br.Write(data_short)
+                    Case "short", "id16"
+                        Dim data_short As Short = plugin_struct(curTagClass).values(i).data
+                        br.Write(data_short)
 
-                Case "bitmask32"
-                    Dim bitmasktoint As Integer = plugin_struct(curTagClass).values(i).data.ToInt
-                    br.Write(bitmasktoint)
+                    Case "bitmask32"
+                        Dim bitmasktoint As Integer = plugin_struct(curTagClass).values(i).data.ToInt
+                        br.Write(bitmasktoint)
 
-            End Select
-        Next
+                End Select
+            Next
 
-        br.Close()
-        br = Nothing
-        fs.Close()
-        fs = Nothing
+        Finally
+            br.Close()
+            br = Nothing
+            fs.Close()
+            fs = Nothing
+        End Try
     End Function
 
     Public Function WriteTag()
@@ -103,75 +106,79 @@ Partial Public Class MainForm
         ' Open the file for writing
         Dim fs As FileStream = New FileStream(HaloMap.mapSelection, FileMode.Open)
         br = New BinaryWriter(fs)
+        Try
 
-        For i = 0 To plugin_struct(0).values.Length - 1
-            ' Offsets in plugin_struct(0) are relative to the start of the selected tag's meta.
-            br.BaseStream.Seek(HaloMap.tag(curPosition).metaOffset + plugin_struct(0).values(i).offset, SeekOrigin.Begin)
+            For i = 0 To plugin_struct(0).values.Length - 1
+                ' Offsets in plugin_struct(0) are relative to the start of the selected tag's meta.
+                br.BaseStream.Seek(HaloMap.tag(curPosition).metaOffset + plugin_struct(0).values(i).offset, SeekOrigin.Begin)
 
-            Select Case plugin_struct(0).values(i).type
-                Case "float"
-                    ' An empty text box comes back as "", which cannot be converted to a number,
-                    ' so it is written as 0.
-                    If TypeOf plugin_struct(0).values(i).data Is String = True Then
-                        If plugin_struct(0).values(i).data = "" Then
-                            plugin_struct(0).values(i).data = 0
+                Select Case plugin_struct(0).values(i).type
+                    Case "float"
+                        ' An empty text box comes back as "", which cannot be converted to a number,
+                        ' so it is written as 0.
+                        If TypeOf plugin_struct(0).values(i).data Is String = True Then
+                            If plugin_struct(0).values(i).data = "" Then
+                                plugin_struct(0).values(i).data = 0
+                            End If
                         End If
-                    End If
-                    Dim data_Float As Single = plugin_struct(0).values(i).data
-                    br.Write(data_Float)
+                        Dim data_Float As Single = plugin_struct(0).values(i).data
+                        br.Write(data_Float)
 
-                Case "string32", "string256"
-                    Dim data_byte As String = plugin_struct(0).values(i).data
-                    br.Write(data_byte)
+                    Case "string32", "string256"
+                        Dim data_byte As String = plugin_struct(0).values(i).data
+                        Dim fieldLength As Integer = If(plugin_struct(0).values(i).type = "string32", 32, 256)
+                        br.Write((data_byte & New String(vbNullChar, fieldLength)).ToCharArray(0, fieldLength))
 
-                Case "unicode64"
-                    WriteUnicodeString(br, plugin_struct(0).values(i).data, 32)
+                    Case "unicode64"
+                        WriteUnicodeString(br, plugin_struct(0).values(i).data, 32)
 
-                Case "unicode256"
-                    WriteUnicodeString(br, plugin_struct(0).values(i).data, 128)
+                    Case "unicode256"
+                        WriteUnicodeString(br, plugin_struct(0).values(i).data, 128)
 
-                Case "id32", "integer"
-                    If TypeOf plugin_struct(0).values(i).data Is String = True Then
-                        If plugin_struct(0).values(i).data = "" Then
-                            plugin_struct(0).values(i).data = 0
+                    Case "id32", "integer"
+                        If TypeOf plugin_struct(0).values(i).data Is String = True Then
+                            If plugin_struct(0).values(i).data = "" Then
+                                plugin_struct(0).values(i).data = 0
+                            End If
                         End If
-                    End If
-                    Dim data_int As Integer = plugin_struct(0).values(i).data
-                    br.Write(data_int)
+                        Dim data_int As Integer = plugin_struct(0).values(i).data
+                        br.Write(data_int)
 
-                Case "short", "id16"
-                    If TypeOf plugin_struct(0).values(i).data Is String = True Then
-                        If plugin_struct(0).values(i).data = "" Then
-                            plugin_struct(0).values(i).data = 0
+                    Case "short", "id16"
+                        If TypeOf plugin_struct(0).values(i).data Is String = True Then
+                            If plugin_struct(0).values(i).data = "" Then
+                                plugin_struct(0).values(i).data = 0
+                            End If
                         End If
-                    End If
-                    Dim data_short As Short = plugin_struct(0).values(i).data
-                    br.Write(data_short)
+                        Dim data_short As Short = plugin_struct(0).values(i).data
+                        br.Write(data_short)
 
-                Case "reflexive"
-                    If TypeOf plugin_struct(0).values(i).data Is String = True Then
-                        If plugin_struct(0).values(i).data = "" Then
-                            plugin_struct(0).values(i).data = 0
+                    Case "reflexive"
+                        If TypeOf plugin_struct(0).values(i).data Is String = True Then
+                            If plugin_struct(0).values(i).data = "" Then
+                                plugin_struct(0).values(i).data = 0
+                            End If
                         End If
-                    End If
-                    ' The block header is two 4-byte integers: the count at the value's offset,
-                    ' then the pointer right after it.
-                    Dim count As Integer = plugin_struct(0).values(i).count
-                    Dim points As Integer = plugin_struct(0).values(i).data
-                    br.Write(count)
-                    br.Write(points)
+                        ' The block header is two 4-byte integers: the count at the value's offset,
+                        ' then the pointer right after it.
+                        Dim count As Integer = plugin_struct(0).values(i).count
+                        Dim points As Integer = plugin_struct(0).values(i).data
+                        br.Write(count)
+                        br.Write(points)
 
-                Case "bitmask32"
-                    Dim bitmasktoint As Integer = plugin_struct(0).values(i).data.ToInt
-                    br.Write(bitmasktoint)
+                    Case "bitmask32"
+                        Dim bitmasktoint As Integer = plugin_struct(0).values(i).data.ToInt
+                        br.Write(bitmasktoint)
 
-            End Select
-        Next
+                End Select
+            Next
 
-        br.Close()
-        br = Nothing
-        fs.Close()
-        fs = Nothing
+        Finally
+            br.Close()
+            br = Nothing
+            fs.Close()
+            fs = Nothing
+        End Try
     End Function
 
     ''' <summary>
