@@ -86,8 +86,9 @@ Namespace HaloMap
                 Dim entry As Integer = tagStart + (n - 1) * 16
                 tag(n).tagClass = ReadClass(br, entry)
                 tag(n).identifier = ReadInt(br, entry + 4)
-                If ReadInt(br, entry + 8) <> 0 Then
-                    tag(n).metaOffset = ReadInt(br, entry + 8) - mapMagic
+                Dim metaAddress As Integer = ReadInt(br, entry + 8)
+                If metaAddress <> 0 Then
+                    tag(n).metaOffset = metaAddress - mapMagic
                     tag(n).metaSize = ReadInt(br, entry + 12)
                 End If
                 tag(n).filePathOffset = pathTable + ReadInt(br, pathIndex + (n - 1) * 4)
