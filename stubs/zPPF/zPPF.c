@@ -18,6 +18,15 @@ static void put_offset(unsigned char *at, unsigned long long offset)
         at[i] = (unsigned char)(offset >> (8 * i));
 }
 
+/* Writes a record of run bytes, whose offset and data are already in place, and empties it. */
+static void write_record(unsigned char *record, int *run, int *records, FILE *ppf)
+{
+    record[8] = (unsigned char)*run;
+    fwrite(record, 1, 9 + *run, ppf);
+    (*records)++;
+    *run = 0;
+}
+
 static int create_patch(const char *origFile, const char *modFile, const char *ppfFile, const char *description)
 {
     FILE *orig = fopen(origFile, "rb");
@@ -42,18 +51,11 @@ static int create_patch(const char *origFile, const char *modFile, const char *p
                     put_offset(record, offset);
                 record[9 + run++] = (unsigned char)m;
             }
-            if (run > 0 && (o == m || run == MAX_RECORD)) {
-                record[8] = (unsigned char)run;
-                fwrite(record, 1, 9 + run, ppf);
-                records++;
-                run = 0;
-            }
+            if (run > 0 && (o == m || run == MAX_RECORD))
+                write_record(record, &run, &records, ppf);
         }
-        if (run > 0) {
-            record[8] = (unsigned char)run;
-            fwrite(record, 1, 9 + run, ppf);
-            records++;
-        }
+        if (run > 0)
+            write_record(record, &run, &records, ppf);
         fclose(ppf);
     }
     if (orig) fclose(orig);
