@@ -114,8 +114,8 @@ Partial Public Class MainForm
     End Function
 
     ''' <summary>
-    ''' Only the view, mapSelection and a pending reload are reset. No other HaloMap state is
-    ''' touched here.
+    ''' The view, mapSelection, mapLoaded, the selected tag (curPosition) and a pending reload are
+    ''' reset. No other HaloMap state is touched here.
     ''' </summary>
     Public Sub CloseMap()
         StatusLabel.Text = "Status: Closing Map"
@@ -141,6 +141,8 @@ Partial Public Class MainForm
 
         reloaded = False
         HaloMap.mapSelection = ""
+        HaloMap.mapLoaded = False
+        curPosition = 0
         Me.Text = ProgName
         StatusLabel.Text = "Status:"
     End Sub

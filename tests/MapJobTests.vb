@@ -63,7 +63,9 @@ Public Class MapJobTests
         Assert.That(form.treTagInfo.Nodes.Count + form.cmbTagClass.Items.Count + form.lstDependencies.Items.Count, [Is].EqualTo(0))
         Assert.That(form.lblInternalName.Text & form.txtFilePath.Text & form.rtbHex.Text, [Is].Empty)
         form.OpenMapToolStripMenuItem.PerformClick()
-        Assert.That(captions.Last(), [Is].EqualTo("Select a Halo map to open"))
+        form.FixSignatureToolStripMenuItem.PerformClick()
+        form.Button7.PerformClick()
+        Assert.That(captions.Skip(1), [Is].EqualTo({"Select a Halo map to open", "Select a Halo 2 map to open", "Extract Meta"}))
     End Sub
 
     <TestCase(8), TestCase(7)>
