@@ -23,6 +23,12 @@ Public Class PpfTests
         Assert.That(File.ReadAllBytes(files(3)).Take(7), [Is].EqualTo({80, 80, 70, 51, 48, 2, 72}))
         Assert.That(MainForm.PPF(0, files(2), "", files(3), ""), [Is].EqualTo(4))
         Assert.That(File.ReadAllBytes(files(2)), [Is].EqualTo(modded))
+        ' A FILE_ID.DIZ block after the records is no record.
+        Dim diz As String = "@BEGIN_FILE_ID.DIZ" & New String("d"c, 300) & "@END_FILE_ID.DIZ" & ChrW(44) & ChrW(1)
+        File.WriteAllBytes(files(3), File.ReadAllBytes(files(3)).Concat(diz.Select(Function(c) CByte(AscW(c)))).ToArray())
+        File.WriteAllBytes(files(2), original)
+        Assert.That(MainForm.PPF(0, files(2), "", files(3), ""), [Is].EqualTo(4))
+        Assert.That(File.ReadAllBytes(files(2)), [Is].EqualTo(modded))
         Assert.That(MainForm.PPF(0, files(2), "", files(0), ""), [Is].EqualTo(-1))
         Directory.Delete(folder, True)
     End Sub

@@ -75,7 +75,8 @@ static int apply_patch(const char *file, const char *ppfFile)
             fseek(ppf, 1024, SEEK_CUR);
         records = 0;
         unsigned char record[9 + MAX_RECORD];
-        while (fread(record, 1, 9, ppf) == 9) {
+        /* The records end where a FILE_ID.DIZ block, "@BEGIN_FILE_ID.DIZ"..., starts. */
+        while (fread(record, 1, 9, ppf) == 9 && memcmp(record, "@BEGIN_FILE_ID.DIZ", 9) != 0) {
             unsigned long long offset = 0;
             for (int i = 7; i >= 0; i--)
                 offset = (offset << 8) | record[i];
