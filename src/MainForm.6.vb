@@ -224,6 +224,8 @@ Partial Public Class MainForm
                     strMs.Append(DisplayByte(curBytes(i)) & vbLf)
                     strMs2.Append(DisplayUnicode(curBytes(i)) & vbLf)
                 ElseIf i = curBytes.Length - 1 Then
+                    strMs.Append(DisplayByte(curBytes(i)))
+                    strMs2.Append(DisplayUnicode(curBytes(i)))
                 Else
                     strMs.Append(DisplayByte(curBytes(i)) & " ")
                     strMs2.Append(DisplayUnicode(curBytes(i)) & " ")

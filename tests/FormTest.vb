@@ -70,6 +70,18 @@ Public MustInherit Class FormTest
         GetType(Control).GetMethod("OnClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(control, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>
+    ''' Drags the left button over a box from character first to character last, handing its WndProc
+    ''' the button-down, mouse-move and button-up messages a mouse sends.
+    ''' </summary>
+    Protected Shared Sub Drag(ByVal box As TextBoxBase, ByVal first As Integer, ByVal last As Integer)
+        For Each kind As Integer In {&H201, &H200, &H202}
+            Dim at As Point = box.GetPositionFromCharIndex(If(kind = &H201, first, last))
+            Dim m As Message = Message.Create(box.Handle, kind, New IntPtr(1), New IntPtr((at.Y + 2) << 16 Or (at.X + 1)))
+            GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {m})
+        Next
+    End Sub
+
     Protected Function ReadInt(ByVal offset As Integer) As Integer
         Using r As New BinaryReader(File.OpenRead(MapFile))
             r.BaseStream.Position = offset

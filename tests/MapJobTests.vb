@@ -130,15 +130,22 @@ Public Class MapJobTests
         form.TabControl1.SelectedTab = form.TabPage3
         Assert.That(form.rtbHex.Text, Does.StartWith("6D 74 69 62 "))
         Assert.That(form.rtbUnicode.Text, Does.StartWith("m t i b "))
-        form.rtbHex.Select(12, 5)
-        form.rtbHex_KeyUp(form.rtbHex, Nothing)
-        Assert.That({form.rtbUnicode.SelectionStart, form.rtbUnicode.SelectionLength}, [Is].EqualTo({8, 3}))
-        Assert.That(form.lblOffsetInMeta.Text, [Is].EqualTo("0x4"))
-        Assert.That(form.lblOffsetInMap.Text, [Is].EqualTo("0x" & Hex(map.MetaOffset(TestMap.Weapon) + 4)))
-        form.rtbUnicode.Select(2, 3)
-        form.UnicodeMouseUp()
-        Assert.That({form.rtbHex.SelectionStart, form.rtbHex.SelectionLength}, [Is].EqualTo({3, 5}))
-        Assert.That(form.lblOffsetInMeta.Text, [Is].EqualTo("0x1"))
+        ' From the separator after byte 1, then from the second digit of byte 3, to the end of byte 4.
+        Drag(form.rtbHex, 5, 14)
+        Assert.That({form.rtbHex.SelectionStart, form.rtbHex.SelectionLength, form.rtbUnicode.SelectionStart, form.rtbUnicode.SelectionLength}, [Is].EqualTo({6, 8, 4, 5}))
+        Assert.That(form.lblOffsetInMeta.Text, [Is].EqualTo("0x2"))
+        Assert.That(form.lblOffsetInMap.Text, [Is].EqualTo("0x" & Hex(map.MetaOffset(TestMap.Weapon) + 2)))
+        Drag(form.rtbHex, 10, 14)
+        Assert.That({form.rtbHex.SelectionStart, form.rtbHex.SelectionLength, form.rtbUnicode.SelectionStart, form.rtbUnicode.SelectionLength}, [Is].EqualTo({9, 5, 6, 3}))
+        Assert.That(form.lblOffsetInMeta.Text, [Is].EqualTo("0x3"))
+        ' From the space after character 1 to the end of character 3.
+        Drag(form.rtbUnicode, 3, 7)
+        Assert.That({form.rtbUnicode.SelectionStart, form.rtbUnicode.SelectionLength, form.rtbHex.SelectionStart, form.rtbHex.SelectionLength}, [Is].EqualTo({4, 3, 6, 5}))
+        Assert.That(form.lblOffsetInMeta.Text, [Is].EqualTo("0x2"))
+        ' The color table is not a whole number of rows; its last byte ends both views.
+        SelectTag(TestMap.Colors)
+        Assert.That(form.rtbHex.Text, Does.EndWith("00 80 3F"))
+        Assert.That(form.rtbUnicode.Text, Does.EndWith(" ?"))
     End Sub
 
     <TestCase(8), TestCase(7)>

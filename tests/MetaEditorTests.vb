@@ -32,7 +32,7 @@ Public Class MetaEditorTests
         Assert.That(Find("NameTextBox").Text.TrimEnd(ChrW(0)), [Is].EqualTo("blue"))
         Assert.That(Find("BlueTextBox").Text, [Is].EqualTo("1"))
         Find("RedTextBox").Text = "0.25"
-        Dim blue As Integer = map.MetaOffset(TestMap.Colors) + 16 + 48
+        Dim blue As Integer = map.MetaOffset(TestMap.Colors) + map.ColorsMain + 48
         Assert.That(ReadSingle(blue + &H24), [Is].EqualTo(0.25F))
         Assert.That(ReadSingle(blue + &H2C), [Is].EqualTo(1.0F))
         Assert.That(ReadInt(blue), [Is].EqualTo(&H65756C62))

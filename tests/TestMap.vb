@@ -10,6 +10,8 @@ Public Class TestMap
     Public Magic, IndexOffset, TagDataEnd As Integer
     Public MetaOffset(7), MetaSize(7), PathOffset(7) As Integer
     Public ReadOnly Halo2 As Boolean
+    ''' <summary>The size of the color table's Main struct, a reflexive, after which its chunks follow.</summary>
+    Public ReadOnly ColorsMain As Integer
     Private ReadOnly data As New MemoryStream
     Private ReadOnly w As New BinaryWriter(data)
 
@@ -19,7 +21,8 @@ Public Class TestMap
 
     Public Sub New(ByVal version As Integer)
         Halo2 = (version = 8)
-        MetaSize = {0, 48, If(Halo2, 604, 1488), If(Halo2, 48, 64), 16, 16, 32, 112}
+        ColorsMain = If(Halo2, 8, 12)
+        MetaSize = {0, 48, If(Halo2, 604, 1488), If(Halo2, 48, 64), 16, 16, 32, ColorsMain + 96}
         PutClass(0, "head") : Put(4, version) : PutClass(&H7FC, "foot")
         If Halo2 Then WriteHalo2Index() Else WriteHalo1Index()
 
@@ -39,10 +42,10 @@ Public Class TestMap
             Put(MetaOffset(Bitmap + k \ 4) + (k Mod 4) * 4, k + 1)
             Put(MetaOffset(Bsp) + k * 4, k + 9)
         Next
-        Dim colo As Integer = MetaOffset(Colors)
-        Reflexive(colo, 2, colo + 16)
-        PutText(colo + 16, "red") : w.Seek(colo + 48, SeekOrigin.Begin) : w.Write(1.0F) : w.Write(1.0F) : w.Write(0F) : w.Write(0F)
-        PutText(colo + 64, "blue") : w.Seek(colo + 96, SeekOrigin.Begin) : w.Write(1.0F) : w.Write(0F) : w.Write(0F) : w.Write(1.0F)
+        Dim colo As Integer = MetaOffset(Colors), red As Integer = colo + ColorsMain
+        Reflexive(colo, 2, red)
+        PutText(red, "red") : w.Seek(red + 32, SeekOrigin.Begin) : w.Write(1.0F) : w.Write(1.0F) : w.Write(0F) : w.Write(0F)
+        PutText(red + 48, "blue") : w.Seek(red + 80, SeekOrigin.Begin) : w.Write(1.0F) : w.Write(0F) : w.Write(0F) : w.Write(1.0F)
         Put(8, data.Length)
     End Sub
 
