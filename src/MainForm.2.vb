@@ -23,7 +23,10 @@ Partial Public Class MainForm
         StatusLabel.Text = "Status: Reading Map"
         HaloMap.LoadMap()
 
-        If HaloMap.mapLoaded = False Then Exit Function
+        If HaloMap.mapLoaded = False Then
+            CloseMap()
+            Exit Function
+        End If
         Me.Text = ProgName & " - " & IIf(ReleaseType = "PR", "Pre-Release - ", "") & HaloMap.realMapName & " (" & HaloMap.mapSelection & ")"
 
         ' Adding 4294967296 (2^32) shows a negative 32-bit value as its unsigned form, e.g. -1

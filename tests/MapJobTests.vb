@@ -42,8 +42,8 @@ Public Class MapJobTests
 
     <Test>
     Public Sub AFileThatIsNoMapLoadsNothing()
+        OpenMap(8)
         File.WriteAllText(MapFile, New String("x"c, 4096))
-        form.HaloMap.mapSelection = MapFile
         form.reloaded = True
         form.OpenMap()
         Application.DoEvents()
