@@ -89,6 +89,8 @@ Partial Public Class MainForm
         ' Single-player maps prefer a "-sp" plugin when one exists and fall back to the plain
         ' class file otherwise.
         If HaloMap.mapType = 0 And File.Exists(Application.StartupPath & "\" & plugVersion & curTagType & "-sp.xml") Then curTagType = curTagType & "-sp"
+        ' The old plugin controls are disposed, which also takes them off the panel.
+        While pnlMetaEditor.Controls.Count > 0 : pnlMetaEditor.Controls(0).Dispose() : End While
         ' A plugin is only used when its file exists and the tag has meta. Otherwise the panel is
         ' emptied and PluginLoaded is cleared.
         If File.Exists(Application.StartupPath & "\" & plugVersion & curTagType & ".xml") And HaloMap.tag(curPosition).metaSize > 0 Then
@@ -150,8 +152,8 @@ Partial Public Class MainForm
                 Me.plugin_struct(j).values(i).offset = Integer.Parse(Mid(fields(1).InnerText, 3), NumberStyles.HexNumber)
                 Me.plugin_struct(j).values(i).name = fields(2).InnerText
 
-                ' offset_options is only allocated when a field has a fourth child. Otherwise it
-                ' stays unset.
+                ' offset_options gets an entry for each child after the third; a field with only
+                ' three children gets an empty array.
                 If fields.Count - 3 > 0 Then
                     ReDim Me.plugin_struct(j).values(i).offset_options(fields.Count - 4)
                     ' Each option or bitmask child at position k fills entry k - 3. Children with
@@ -166,6 +168,8 @@ Partial Public Class MainForm
                                 Me.plugin_struct(j).values(i).offset_options(k - 3).op_name = fields(k).ChildNodes(1).InnerText
                         End Select
                     Next
+                Else
+                    Me.plugin_struct(j).values(i).offset_options = New OFFSET_OPTIONS() {}
                 End If
             Next
         Next
@@ -176,42 +180,45 @@ Partial Public Class MainForm
         ' must exist and must not be read-only.
         Dim fs As New FileStream(Me.HaloMap.mapSelection, FileMode.Open)
         Dim r As New BinaryReader(fs)
+        Try
 
-        ' Only the first struct is read from the map, so other structs never get data from this
-        ' method. Each value is read at the tag's meta offset plus its field offset. For example,
-        ' 0x1000 + 0x1C = 0x101C.
-        For i As Integer = 0 To Me.plugin_struct(0).values.Length - 1
-            r.BaseStream.Seek(Me.HaloMap.tag(Me.curPosition).metaOffset + Me.plugin_struct(0).values(i).offset, SeekOrigin.Begin)
-            Select Case Me.plugin_struct(0).values(i).type
-                Case "float"
-                    Me.plugin_struct(0).values(i).data = r.ReadSingle
-                Case "string32"
-                    Me.plugin_struct(0).values(i).data = ReadString(r, 32)
-                Case "string256"
-                    Me.plugin_struct(0).values(i).data = ReadString(r, 256)
-                Case "unicode64"
-                    Me.plugin_struct(0).values(i).data = ReadUnicodeString(r, 64)
-                Case "unicode256"
-                    Me.plugin_struct(0).values(i).data = ReadUnicodeString(r, 256)
-                Case "id32"
-                    Me.plugin_struct(0).values(i).data = r.ReadInt32
-                Case "integer"
-                    Me.plugin_struct(0).values(i).data = r.ReadInt32
-                Case "short", "id16"
-                    Me.plugin_struct(0).values(i).data = r.ReadInt16
-                Case "reflexive"
-                    ' A reflexive is two Int32 values: the count comes first, then the value
-                    ' stored as data.
-                    Me.plugin_struct(0).values(i).count = r.ReadInt32
-                    Me.plugin_struct(0).values(i).data = r.ReadInt32
-                Case "bitmask32"
-                    Me.plugin_struct(0).values(i).data = New BitMask(r.ReadInt32)
-            End Select
-        Next
-        r.Close()
-        r = Nothing
-        fs.Close()
-        fs = Nothing
+            ' Only the first struct is read from the map, so other structs never get data from this
+            ' method. Each value is read at the tag's meta offset plus its field offset. For example,
+            ' 0x1000 + 0x1C = 0x101C.
+            For i As Integer = 0 To Me.plugin_struct(0).values.Length - 1
+                r.BaseStream.Seek(Me.HaloMap.tag(Me.curPosition).metaOffset + Me.plugin_struct(0).values(i).offset, SeekOrigin.Begin)
+                Select Case Me.plugin_struct(0).values(i).type
+                    Case "float"
+                        Me.plugin_struct(0).values(i).data = r.ReadSingle
+                    Case "string32"
+                        Me.plugin_struct(0).values(i).data = ReadString(r, 32)
+                    Case "string256"
+                        Me.plugin_struct(0).values(i).data = ReadString(r, 256)
+                    Case "unicode64"
+                        Me.plugin_struct(0).values(i).data = ReadUnicodeString(r, 64)
+                    Case "unicode256"
+                        Me.plugin_struct(0).values(i).data = ReadUnicodeString(r, 256)
+                    Case "id32"
+                        Me.plugin_struct(0).values(i).data = r.ReadInt32
+                    Case "integer"
+                        Me.plugin_struct(0).values(i).data = r.ReadInt32
+                    Case "short", "id16"
+                        Me.plugin_struct(0).values(i).data = r.ReadInt16
+                    Case "reflexive"
+                        ' A reflexive is two Int32 values: the count comes first, then the value
+                        ' stored as data.
+                        Me.plugin_struct(0).values(i).count = r.ReadInt32
+                        Me.plugin_struct(0).values(i).data = r.ReadInt32
+                    Case "bitmask32"
+                        Me.plugin_struct(0).values(i).data = New BitMask(r.ReadInt32)
+                End Select
+            Next
+        Finally
+            r.Close()
+            r = Nothing
+            fs.Close()
+            fs = Nothing
+        End Try
     End Function
 
     Public Function LoadPluginUI()

@@ -164,8 +164,9 @@ Partial Public Class MainForm
     End Function
 
     Function ReadMeta()
+        Dim curFileStream As FileStream = Nothing
         Try
-            Dim curFileStream As New FileStream(HaloMap.mapSelection, FileMode.Open)
+            curFileStream = New FileStream(HaloMap.mapSelection, FileMode.Open)
             Dim reader As New BinaryReader(curFileStream)
             reader.BaseStream.Position = HaloMap.tag(curPosition).metaOffset
             Dim u As Long = CLng(HaloMap.tag(curPosition).metaSize / 4)
@@ -192,6 +193,9 @@ Partial Public Class MainForm
             reader = Nothing
         Catch ex As Exception
             MsgBox(ex.Message)
+        Finally
+            ' A read that failed leaves the map open; it is closed here.
+            If curFileStream IsNot Nothing Then curFileStream.Close()
         End Try
     End Function
 
@@ -218,7 +222,7 @@ Partial Public Class MainForm
             c(a) = ChrW(d)
             a += 1
         End While
-        ReadUnicodeString = New String(c)
+        ReadUnicodeString = New String(c, 0, a)
     End Function
 
     Private Sub SomethingEdited(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -233,7 +237,8 @@ Partial Public Class MainForm
                     ReadReflexive(Mid$(curCbox.Name, 1, curCbox.Name.IndexOf("ComboBox")), curIndex)
                     ' The reflexive values have just been replaced, so the whole panel is rebuilt
                     ' from them. The old combo box is gone, and the new one is found by name
-                    ' below.
+                    ' below. The old controls are disposed, which also takes them off the panel.
+                    While pnlMetaEditor.Controls.Count > 0 : pnlMetaEditor.Controls(0).Dispose() : End While
                     pnlMetaEditor.Controls.Clear()
                     LoadPluginUI()
                     For i As Integer = 0 To pnlMetaEditor.Controls.Count - 1
@@ -312,62 +317,65 @@ Partial Public Class MainForm
     Function ReadReflexive(ByVal type As String, ByVal num As Integer)
         Dim curFileStream As New FileStream(HaloMap.mapSelection, FileMode.Open)
         Dim reader As New BinaryReader(curFileStream)
-        Dim i As Integer, q As Integer, f As Integer
-        Dim reflexOffset, reflexID
-        For i = 0 To plugin_struct(0).values.Length - 1
-            ' The main structure's value with this name holds the reflexive's pointer. If several
-            ' values match, the last one wins.
-            If plugin_struct(0).values(i).name = type Then
-                reflexOffset = plugin_struct(0).values(i).data
-            End If
-        Next
-        For i = 0 To plugin_struct.Length - 1
-            If plugin_struct(i).name = type Then
-                reflexID = i
-            End If
-        Next
-        ' Converts the pointer to a file offset and steps to entry num. For example, a pointer of
-        ' mapMagic+5000 with an entry size of 48 and num 2 gives file offset 5096.
-        reflexOffset = reflexOffset - HaloMap.mapMagic + (num * plugin_struct(reflexID).size) 'offset of the reflexive in the file
-        For q = 0 To plugin_struct(reflexID).values.Length - 1
-            ' Every field is sought from the entry start, so fields of different lengths, or
-            ' strings that stop early, never shift the fields after them.
-            reader.BaseStream.Seek(reflexOffset + plugin_struct(reflexID).values(q).offset, SeekOrigin.Begin)
-            Select Case plugin_struct(reflexID).values(q).type
-                Case "float"
-                    plugin_struct(reflexID).values(q).data = reader.ReadSingle
-                Case "string32"
-                    plugin_struct(reflexID).values(q).data = ""
-                    ' Reads at most 31 bytes, and stops before a line feed or carriage return.
-                    For f = 0 To 31 - 1
-                        If reader.PeekChar = 10 Then Exit For
-                        If reader.PeekChar = 13 Then Exit For
-                        plugin_struct(reflexID).values(q).data &= Chr(reader.ReadByte)
-                    Next
-                Case "string256"
-                    plugin_struct(reflexID).values(q).data = ""
-                    For f = 0 To 255 - 1
-                        If reader.PeekChar = 10 Then Exit For
-                        If reader.PeekChar = 13 Then Exit For
-                        plugin_struct(reflexID).values(q).data &= Chr(reader.ReadByte)
-                    Next
-                Case "unicode64"
-                    plugin_struct(reflexID).values(q).data = ReadUnicodeString(reader, 64)
-                Case "unicode256"
-                    plugin_struct(reflexID).values(q).data = ReadUnicodeString(reader, 256)
-                Case "id32", "integer"
-                    plugin_struct(reflexID).values(q).data = reader.ReadInt32
-                Case "short", "id16"
-                    plugin_struct(reflexID).values(q).data = reader.ReadInt16
-                Case "bitmask32"
-                    ' Types not listed here leave the field's data unchanged.
-                    plugin_struct(reflexID).values(q).data = New BitMask(reader.ReadInt32)
-            End Select
-        Next
-        reader.Close()
-        reader = Nothing
-        curFileStream.Close()
-        curFileStream = Nothing
+        Try
+            Dim i As Integer, q As Integer, f As Integer
+            Dim reflexOffset, reflexID
+            For i = 0 To plugin_struct(0).values.Length - 1
+                ' The main structure's value with this name holds the reflexive's pointer. If several
+                ' values match, the last one wins.
+                If plugin_struct(0).values(i).name = type Then
+                    reflexOffset = plugin_struct(0).values(i).data
+                End If
+            Next
+            For i = 0 To plugin_struct.Length - 1
+                If plugin_struct(i).name = type Then
+                    reflexID = i
+                End If
+            Next
+            ' Converts the pointer to a file offset and steps to entry num. For example, a pointer of
+            ' mapMagic+5000 with an entry size of 48 and num 2 gives file offset 5096.
+            reflexOffset = reflexOffset - HaloMap.mapMagic + (num * plugin_struct(reflexID).size) 'offset of the reflexive in the file
+            For q = 0 To plugin_struct(reflexID).values.Length - 1
+                ' Every field is sought from the entry start, so fields of different lengths, or
+                ' strings that stop early, never shift the fields after them.
+                reader.BaseStream.Seek(reflexOffset + plugin_struct(reflexID).values(q).offset, SeekOrigin.Begin)
+                Select Case plugin_struct(reflexID).values(q).type
+                    Case "float"
+                        plugin_struct(reflexID).values(q).data = reader.ReadSingle
+                    Case "string32"
+                        plugin_struct(reflexID).values(q).data = ""
+                        ' Reads at most 31 bytes, and stops before a line feed or carriage return.
+                        For f = 0 To 31 - 1
+                            If reader.PeekChar = 10 Then Exit For
+                            If reader.PeekChar = 13 Then Exit For
+                            plugin_struct(reflexID).values(q).data &= Chr(reader.ReadByte)
+                        Next
+                    Case "string256"
+                        plugin_struct(reflexID).values(q).data = ""
+                        For f = 0 To 255 - 1
+                            If reader.PeekChar = 10 Then Exit For
+                            If reader.PeekChar = 13 Then Exit For
+                            plugin_struct(reflexID).values(q).data &= Chr(reader.ReadByte)
+                        Next
+                    Case "unicode64"
+                        plugin_struct(reflexID).values(q).data = ReadUnicodeString(reader, 64)
+                    Case "unicode256"
+                        plugin_struct(reflexID).values(q).data = ReadUnicodeString(reader, 256)
+                    Case "id32", "integer"
+                        plugin_struct(reflexID).values(q).data = reader.ReadInt32
+                    Case "short", "id16"
+                        plugin_struct(reflexID).values(q).data = reader.ReadInt16
+                    Case "bitmask32"
+                        ' Types not listed here leave the field's data unchanged.
+                        plugin_struct(reflexID).values(q).data = New BitMask(reader.ReadInt32)
+                End Select
+            Next
+        Finally
+            reader.Close()
+            reader = Nothing
+            curFileStream.Close()
+            curFileStream = Nothing
+        End Try
     End Function
 
     Function SetOption(ByVal valName As String, ByVal val As Object) As Boolean

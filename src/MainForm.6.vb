@@ -245,6 +245,7 @@ Partial Public Class MainForm
             rtbUnicode.Text = strMs2.ToString
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Function
 

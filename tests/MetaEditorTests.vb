@@ -58,6 +58,17 @@ Public Class MetaEditorTests
     End Sub
 
     <Test>
+    Public Sub AnIdOrBitmaskFieldWithNoOptionsGetsAnEmptyGroup()
+        OpenMap(8)
+        Dim plugin As String = Path.Combine(folder, "matg.xml")
+        File.WriteAllText(plugin, "<plugin><struct><name>Main</name><size>48</size>" &
+            "<field><type>id16</type><offset>0x0A</offset><name>Mode</name></field>" &
+            "<field><type>bitmask32</type><offset>0x0C</offset><name>Flags</name></field></struct></plugin>")
+        LoadPlugin(TestMap.Globals, plugin)
+        Assert.That(Find("ModeGroup").Controls.Count + Find("FlagsGroup").Controls.Count, [Is].EqualTo(0))
+    End Sub
+
+    <Test>
     Public Sub AValueTheFieldCannotTakeShowsTheErrorMessage()
         OpenMap(8)
         LoadPlugin(TestMap.Globals, "data/globals.xml")
