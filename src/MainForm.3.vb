@@ -261,8 +261,7 @@ Partial Public Class MainForm
                     Return "Actor Variant"
                 Case "antr"
                     Return "Animation Trigger"
-                ' Unlike "sky " in the version 8 table, this code has no trailing space.
-                Case "sky"
+                Case "sky "
                     Return "Sky"
                 Case "grhi"
                     Return "Grenade HUD Interface"
