@@ -396,52 +396,60 @@ Partial Public Class MainForm
     End Function
 
     Public Function SaveDependencyChanges()
+        ' A class and path that no tag has are refused before anything is written.
+        If cmbSwapDependency.Text <> "Null" AndAlso LocateByStuff(cmbSwapTagClass.Text, cmbSwapDependency.Text) = -1 Then
+            MsgBox("No " & cmbSwapTagClass.Text & " tag has the path " & cmbSwapDependency.Text, MsgBoxStyle.Information, "Dependency/LonID Swapper")
+            Exit Function
+        End If
         Dim BinWrite As New FileStream(HaloMap.mapSelection, FileMode.Open) 'Open a binary writing function for the opened map.
         Dim FileChanges As BinaryWriter 'Create IO read/writer
         FileChanges = New BinaryWriter(BinWrite) 'Call for the writing
-        If RadDependencies.Checked = True Then 'If the items in this list are dependencies...
-            ' Version 8 maps keep the tag class at the saved offset, with the identifier right
-            ' after its characters; other versions keep the class 8 bytes before the saved offset
-            ' and the identifier 4 bytes after it.
-            If HaloMap.version = 8 Then
-                FileChanges.BaseStream.Position() = Val(lstDependencies.FocusedItem.Tag) 'Goto the saved position of the Dependency.
-            Else
-                FileChanges.BaseStream.Position() = Val(lstDependencies.FocusedItem.Tag) - 8
+        Try
+            If RadDependencies.Checked = True Then 'If the items in this list are dependencies...
+                ' Version 8 maps keep the tag class at the saved offset, with the identifier right
+                ' after its characters; other versions keep the class 8 bytes before the saved offset
+                ' and the identifier 4 bytes after it.
+                If HaloMap.version = 8 Then
+                    FileChanges.BaseStream.Position() = Val(lstDependencies.FocusedItem.Tag) 'Goto the saved position of the Dependency.
+                Else
+                    FileChanges.BaseStream.Position() = Val(lstDependencies.FocusedItem.Tag) - 8
+                End If
+
+                'Write the TagClass (backwards)
+                Dim backTagClass = StrReverse(cmbSwapTagClass.Text)
+                For i = 1 To Len(cmbSwapTagClass.Text)
+                    FileChanges.Write(Chr(Asc(Mid(backTagClass, i, 1))))
+                Next i
             End If
 
-            'Write the TagClass (backwards)
-            Dim backTagClass = StrReverse(cmbSwapTagClass.Text)
-            For i = 1 To Len(cmbSwapTagClass.Text)
-                FileChanges.Write(Chr(Asc(Mid(backTagClass, i, 1))))
-            Next i
-        End If
+            'In this next line, we go to the amount of characters in the tagClass, since we already changed that part.
+            'We locate the dependency now, and swap it.
+            If Not HaloMap.version = 8 Then
+                FileChanges.BaseStream.Position() = Val(lstDependencies.FocusedItem.Tag) + 4
+            End If
 
-        'In this next line, we go to the amount of characters in the tagClass, since we already changed that part.
-        'We locate the dependency now, and swap it.
-        If Not HaloMap.version = 8 Then
-            FileChanges.BaseStream.Position() = Val(lstDependencies.FocusedItem.Tag) + 4
-        End If
+            ' Lone IDs have no class to rewrite; only the identifier at saved offset + 4 changes, on
+            ' every version.
+            If RadLoneIDs.Checked = True Then
+                FileChanges.BaseStream.Position() = Val(lstDependencies.FocusedItem.Tag) + 4
+            End If
 
-        ' Lone IDs have no class to rewrite; only the identifier at saved offset + 4 changes, on
-        ' every version.
-        If RadLoneIDs.Checked = True Then
-            FileChanges.BaseStream.Position() = Val(lstDependencies.FocusedItem.Tag) + 4
-        End If
-
-        If Not cmbSwapDependency.Text = "Null" Then
-            FileChanges.Write(CInt(HaloMap.tag(LocateByStuff(cmbSwapTagClass.Text, cmbSwapDependency.Text)).identifier)) 'Write the identifier in the place of the selected choice in the combobox
-            lstDependencies.FocusedItem.Text = (cmbSwapTagClass.Text + " - " + cmbSwapDependency.Text) 'Change the actual name of the item which was changed
-        Else
-            ' Write(-1) is a 4-byte Integer, so the null takes the same space as an identifier.
-            FileChanges.Write(-1) 'Use -1 to null out a Dependency (Causes Halo to find, and use default item, thus, Null is saved)
-            lstDependencies.FocusedItem.Text = cmbSwapTagClass.Text + " - Null" 'Change it to null if they select it.
-        End If
-        MsgBox("Changes Saved", MsgBoxStyle.Information, "Dependency/LonID Swapper") 'Inform save
-        changesMade = True
-        FileChanges.Close()
-        FileChanges = Nothing
-        BinWrite.Close()
-        BinWrite = Nothing
+            If Not cmbSwapDependency.Text = "Null" Then
+                FileChanges.Write(CInt(HaloMap.tag(LocateByStuff(cmbSwapTagClass.Text, cmbSwapDependency.Text)).identifier)) 'Write the identifier in the place of the selected choice in the combobox
+                lstDependencies.FocusedItem.Text = (cmbSwapTagClass.Text + " - " + cmbSwapDependency.Text) 'Change the actual name of the item which was changed
+            Else
+                ' Write(-1) is a 4-byte Integer, so the null takes the same space as an identifier.
+                FileChanges.Write(-1) 'Use -1 to null out a Dependency (Causes Halo to find, and use default item, thus, Null is saved)
+                lstDependencies.FocusedItem.Text = cmbSwapTagClass.Text + " - Null" 'Change it to null if they select it.
+            End If
+            MsgBox("Changes Saved", MsgBoxStyle.Information, "Dependency/LonID Swapper") 'Inform save
+            changesMade = True
+        Finally
+            FileChanges.Close()
+            FileChanges = Nothing
+            BinWrite.Close()
+            BinWrite = Nothing
+        End Try
 
     End Function
 

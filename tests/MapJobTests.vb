@@ -100,6 +100,13 @@ Public Class MapJobTests
         Assert.That(ReadInt(map.MetaOffset(TestMap.Weapon) + If(map.Halo2, 4, 12)), [Is].EqualTo(TestMap.ID(TestMap.Scope)))
         Assert.That(ReadInt(map.MetaOffset(TestMap.Weapon)), [Is].EqualTo(&H6269746D))
         Assert.That(form.lstDependencies.Items(0).Text, [Is].EqualTo("bitm - " & TestMap.Paths(TestMap.Scope)))
+        ' A path that no tag has is refused with a message, and nothing is written.
+        Dim before() As Byte = File.ReadAllBytes(MapFile)
+        form.cmbSwapTagClass.Text = "weap"
+        form.butSwapDependency.PerformClick()
+        Application.DoEvents()
+        Assert.That(captions, [Is].EqualTo({"Dependency/LonID Swapper", "Dependency/LonID Swapper"}))
+        Assert.That(File.ReadAllBytes(MapFile), [Is].EqualTo(before))
     End Sub
 
     <TestCase(8), TestCase(7)>
