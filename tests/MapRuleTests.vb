@@ -55,6 +55,23 @@ Public Class MapRuleTests
         Dim record As Integer = map.MetaOffset(TestMap.Scenario) + If(map.Halo2, 536, 1456)
         Assert.That(ReadInt(record), [Is].EqualTo(&H1234))
         Assert.That(ReadInt(record + 4), [Is].EqualTo(32))
+        ' With two BSPs, records moved to the end of the file, the first one saves its own record.
+        OpenMap(version)
+        Dim size As Integer = If(map.Halo2, 68, 32), records As Integer = CInt(New FileInfo(MapFile).Length)
+        Using w As New BinaryWriter(File.OpenWrite(MapFile))
+            w.Seek(form.HaloMap.tagStart + (TestMap.Scope - 1) * If(map.Halo2, 16, 32), SeekOrigin.Begin) : w.Write("psbs".ToCharArray())
+            w.Seek(map.MetaOffset(TestMap.Scenario) + If(map.Halo2, 528, 1444), SeekOrigin.Begin) : w.Write(2) : w.Write(records + map.Magic)
+            For Each n As Integer In {TestMap.Scope, TestMap.Bsp}
+                w.Seek(records + (n - TestMap.Scope) * size, SeekOrigin.Begin) : w.Write(map.MetaOffset(n)) : w.Write(map.MetaSize(n))
+                w.Seek(records + (n - TestMap.Scope) * size + If(map.Halo2, 20, 28), SeekOrigin.Begin) : w.Write(TestMap.ID(n))
+            Next
+        End Using
+        form.reloaded = True
+        form.OpenMap()
+        SelectTag(TestMap.Scope)
+        form.txtTagOffset.Text = "1234"
+        form.Button5.PerformClick()
+        Assert.That({ReadInt(records), ReadInt(records + size)}, [Is].EqualTo({&H1234, map.MetaOffset(TestMap.Bsp)}))
     End Sub
 
     <Test>
