@@ -34,10 +34,13 @@ Partial Public Class MainForm
             StatusLabel.Text = "Status: Extracting Meta"
             ' Lets the status label repaint before the long extraction runs on the UI thread.
             Application.DoEvents()
-            Call ExtractMeta(curPosition, filePath, fileName, False, FS, False)
-            StatusLabel.Text = "Status:"
-            FS.Close() : FS = Nothing
-            BR.Close() : BR = Nothing
+            Try
+                Call ExtractMeta(curPosition, filePath, fileName, False, FS, False)
+                StatusLabel.Text = "Status:"
+            Finally
+                FS.Close() : FS = Nothing
+                BR.Close() : BR = Nothing
+            End Try
             MsgBox("Done Writing Meta", MsgBoxStyle.Information, "Extract Meta")
         End If
         If cbxRecursive.Checked = True Then
@@ -55,13 +58,18 @@ Partial Public Class MainForm
             BR = New BinaryReader(FS)
             StatusLabel.Text = "Status: Extracting Meta"
             Application.DoEvents()
-            ' Starts the visited list with one empty slot. That slot is filled and the list grown
-            ' at each recursive step.
+            ' Starts the visited list with the tag itself and one empty slot. That slot is filled
+            ' and the list grown at each recursive step.
             ReDim prevExtractedTag(0)
-            Call ExtractMeta(curPosition, filePath, fileName, True, FS, False)
-            StatusLabel.Text = "Status:"
-            FS.Close() : FS = Nothing
-            BR.Close() : BR = Nothing
+            prevExtractedTag(0) = HaloMap.tag(curPosition).filePath & "." & HaloMap.tag(curPosition).tagClass
+            ReDim Preserve prevExtractedTag(1)
+            Try
+                Call ExtractMeta(curPosition, filePath, fileName, True, FS, False)
+                StatusLabel.Text = "Status:"
+            Finally
+                FS.Close() : FS = Nothing
+                BR.Close() : BR = Nothing
+            End Try
             MsgBox("Done Writing Meta", MsgBoxStyle.Information, "Extract Meta Recursively")
         End If
     End Function
@@ -126,114 +134,121 @@ Partial Public Class MainForm
         ' The joins above leave doubled separators, such as midPath ending in "\" followed by "\"
         ' & tagFileName.
         savedLocation = Replace(savedLocation, "\\", "\")
-        ' FileMode.Create overwrites an existing file of the same name.
-        BW = New BinaryWriter(New FileStream(savedLocation, FileMode.Create))
-        For index = 0 To MetaArray.Length - 1
-            BW.Write(CInt(MetaArray(index)))
-        Next
-        BW.Close()
-        BW = Nothing
-        ' InjectMeta looks for exactly this name, the .meta path with ".xml" appended.
-        xmlWriter = New XmlTextWriter(savedLocation & ".xml", Nothing)
-        xmlWriter.Formatting = Formatting.Indented
-        xmlWriter.WriteStartDocument()
-        xmlWriter.WriteComment("Meta Extracted With Project X")
-        xmlWriter.WriteStartElement("Data")
-        xmlWriter.WriteElementString("MapName", HaloMap.mapName)
-        xmlWriter.WriteElementString("MapVersion", HaloMap.version)
-        If HaloMap.version = 8 Then
-            xmlWriter.WriteElementString("TagClass", HaloMap.tag(curPos).tagClass)
-        Else
-            xmlWriter.WriteElementString("TagClass1", HaloMap.tag(curPos).tagClass)
-            xmlWriter.WriteElementString("TagClass2", HaloMap.tag(curPos).tagClass2)
-            xmlWriter.WriteElementString("TagClass3", HaloMap.tag(curPos).tagClass3)
-        End If
-        xmlWriter.WriteElementString("Filename", HaloMap.tag(curPos).filePath)
-        For index = 0 To MetaArray.Length - 1 '--> Dependency test
+        Try
+            ' FileMode.Create overwrites an existing file of the same name.
+            BW = New BinaryWriter(New FileStream(savedLocation, FileMode.Create))
+            For index = 0 To MetaArray.Length - 1
+                BW.Write(CInt(MetaArray(index)))
+            Next
+            BW.Close()
+            BW = Nothing
+            ' InjectMeta looks for exactly this name, the .meta path with ".xml" appended.
+            xmlWriter = New XmlTextWriter(savedLocation & ".xml", Nothing)
+            xmlWriter.Formatting = Formatting.Indented
+            xmlWriter.WriteStartDocument()
+            xmlWriter.WriteComment("Meta Extracted With Project X")
+            xmlWriter.WriteStartElement("Data")
+            xmlWriter.WriteElementString("MapName", HaloMap.mapName)
+            xmlWriter.WriteElementString("MapVersion", HaloMap.version)
             If HaloMap.version = 8 Then
-                ' Zero, -1 and this fixed value are never treated as pointers or IDs.
-                If MetaArray(index) <> 0 And MetaArray(index) <> -1 And MetaArray(index) <> -892679478 Then                  'Metas are arrays of signed longs.
-                    ' Subtracting mapMagic turns the stored pointer into a file offset so it can
-                    ' be compared with metaOffset.
-                    dblData = MetaArray(index) - HaloMap.mapMagic 'Because data can very easily be very large, conversion to sign magnitude is needed
-                    If FindIfOffset(MetaArray(index)) = True Then
-                        ' Only pointers into this tag's own meta are recorded, with an inclusive
-                        ' upper bound. Example: metaOffset 0x1000 and an offset of 0x1080 give
-                        ' Translation 0x80.
-                        If dblData >= HaloMap.tag(curPos).metaOffset And dblData <= HaloMap.tag(curPos).metaOffset + HaloMap.tag(curPos).metaSize Then
-                            xmlWriter.WriteStartElement("Reflexive")
-                            ' Location is a byte offset, so word index 5 is written as 0x14.
-                            xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
-                            Dim translation As Integer = dblData - HaloMap.tag(curPos).metaOffset
-                            xmlWriter.WriteElementString("Translation", "0x" & Hex(translation))
-                            ' The chunk count is the word just before the pointer.
-                            xmlWriter.WriteElementString("ChunkCount", MetaArray(index - 1))
-                            xmlWriter.WriteEndElement()
-                        End If
-                    Else
-                        If IsIDPresent(MetaArray(index)) Then
-                            If index > 0 Then
-                                ' In this version, the word before an ID decides whether it is a
-                                ' Dependency or a LoneID.
-                                strWriter = ConvertToString(MetaArray(index - 1))
-                            Else
-                                ' Index 0 has no preceding word, so "0" is checked instead.
-                                strWriter = 0                   ' Terrible work Around.
-                            End If
-                            If HaloMap.IsTag(strWriter) Then
-                                xmlWriter.WriteStartElement("Dependency")
-                                xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
-                                xmlWriter.WriteElementString("Tagclass", HaloMap.tag(LocateID(MetaArray(index))).tagClass)
-                                xmlWriter.WriteElementString("Filename", HaloMap.tag(LocateID(MetaArray(index))).filePath)
-                                xmlWriter.WriteEndElement()
-                            Else
-                                xmlWriter.WriteStartElement("LoneID")
-                                xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
-                                xmlWriter.WriteElementString("Tagclass", HaloMap.tag(LocateID(MetaArray(index))).tagClass)
-                                xmlWriter.WriteElementString("Filename", HaloMap.tag(LocateID(MetaArray(index))).filePath)
-                                xmlWriter.WriteEndElement()
-                            End If
-                        End If
-                    End If
-                End If
+                xmlWriter.WriteElementString("TagClass", HaloMap.tag(curPos).tagClass)
             Else
-                If MetaArray(index) <> 0 And MetaArray(index) <> -1 And MetaArray(index) <> -892679478 Then                  'Metas are arrays of signed longs.
-                    dblData = MetaArray(index) - HaloMap.mapMagic 'Because data can very easily be very large, conversion to sign magnitude is needed
-                    If FindIfOffset(MetaArray(index)) = True Then
-                        If dblData >= HaloMap.tag(curPos).metaOffset And dblData <= HaloMap.tag(curPos).metaOffset + HaloMap.tag(curPos).metaSize Then
-                            xmlWriter.WriteStartElement("Reflexive")
-                            xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
-                            Dim translation As Integer = dblData - HaloMap.tag(curPos).metaOffset
-                            xmlWriter.WriteElementString("Translation", "0x" & Hex(translation))
-                            xmlWriter.WriteElementString("ChunkCount", MetaArray(index - 1))
-                            xmlWriter.WriteEndElement()
+                xmlWriter.WriteElementString("TagClass1", HaloMap.tag(curPos).tagClass)
+                xmlWriter.WriteElementString("TagClass2", HaloMap.tag(curPos).tagClass2)
+                xmlWriter.WriteElementString("TagClass3", HaloMap.tag(curPos).tagClass3)
+            End If
+            xmlWriter.WriteElementString("Filename", HaloMap.tag(curPos).filePath)
+            For index = 0 To MetaArray.Length - 1 '--> Dependency test
+                If HaloMap.version = 8 Then
+                    ' Zero, -1 and this fixed value are never treated as pointers or IDs.
+                    If MetaArray(index) <> 0 And MetaArray(index) <> -1 And MetaArray(index) <> -892679478 Then                  'Metas are arrays of signed longs.
+                        ' Subtracting mapMagic turns the stored pointer into a file offset so it can
+                        ' be compared with metaOffset.
+                        dblData = MetaArray(index) - HaloMap.mapMagic 'Because data can very easily be very large, conversion to sign magnitude is needed
+                        If FindIfOffset(MetaArray(index)) = True Then
+                            ' Only pointers into this tag's own meta are recorded, with an inclusive
+                            ' upper bound. Example: metaOffset 0x1000 and an offset of 0x1080 give
+                            ' Translation 0x80.
+                            If dblData >= HaloMap.tag(curPos).metaOffset And dblData <= HaloMap.tag(curPos).metaOffset + HaloMap.tag(curPos).metaSize Then
+                                xmlWriter.WriteStartElement("Reflexive")
+                                ' Location is a byte offset, so word index 5 is written as 0x14.
+                                xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
+                                Dim translation As Integer = dblData - HaloMap.tag(curPos).metaOffset
+                                xmlWriter.WriteElementString("Translation", "0x" & Hex(translation))
+                                ' The chunk count is the word just before the pointer; the first word
+                                ' has none before it, so "0" is written.
+                                xmlWriter.WriteElementString("ChunkCount", If(index > 0, MetaArray(index - 1), "0"))
+                                xmlWriter.WriteEndElement()
+                            End If
+                        Else
+                            If IsIDPresent(MetaArray(index)) Then
+                                If index > 0 Then
+                                    ' In this version, the word before an ID decides whether it is a
+                                    ' Dependency or a LoneID.
+                                    strWriter = ConvertToString(MetaArray(index - 1))
+                                Else
+                                    ' Index 0 has no preceding word, so "0" is checked instead.
+                                    strWriter = 0                   ' Terrible work Around.
+                                End If
+                                If HaloMap.IsTag(strWriter) Then
+                                    xmlWriter.WriteStartElement("Dependency")
+                                    xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
+                                    xmlWriter.WriteElementString("Tagclass", HaloMap.tag(LocateID(MetaArray(index))).tagClass)
+                                    xmlWriter.WriteElementString("Filename", HaloMap.tag(LocateID(MetaArray(index))).filePath)
+                                    xmlWriter.WriteEndElement()
+                                Else
+                                    xmlWriter.WriteStartElement("LoneID")
+                                    xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
+                                    xmlWriter.WriteElementString("Tagclass", HaloMap.tag(LocateID(MetaArray(index))).tagClass)
+                                    xmlWriter.WriteElementString("Filename", HaloMap.tag(LocateID(MetaArray(index))).filePath)
+                                    xmlWriter.WriteEndElement()
+                                End If
+                            End If
                         End If
-                    Else
-                        If IsIDPresent(MetaArray(index)) Then
-                            ' In other versions, the class word sits three words before the ID.
-                            strWriter = If(index >= 3, MetaArray(index - 3), "0")
-                            If HaloMap.IsTag(ConvertToString(strWriter)) Then
-                                xmlWriter.WriteStartElement("Dependency")
+                    End If
+                Else
+                    If MetaArray(index) <> 0 And MetaArray(index) <> -1 And MetaArray(index) <> -892679478 Then                  'Metas are arrays of signed longs.
+                        dblData = MetaArray(index) - HaloMap.mapMagic 'Because data can very easily be very large, conversion to sign magnitude is needed
+                        If FindIfOffset(MetaArray(index)) = True Then
+                            If dblData >= HaloMap.tag(curPos).metaOffset And dblData <= HaloMap.tag(curPos).metaOffset + HaloMap.tag(curPos).metaSize Then
+                                xmlWriter.WriteStartElement("Reflexive")
                                 xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
-                                xmlWriter.WriteElementString("Tagclass", HaloMap.tag(LocateID(MetaArray(index))).tagClass)
-                                xmlWriter.WriteElementString("Filename", HaloMap.tag(LocateID(MetaArray(index))).filePath)
+                                Dim translation As Integer = dblData - HaloMap.tag(curPos).metaOffset
+                                xmlWriter.WriteElementString("Translation", "0x" & Hex(translation))
+                                xmlWriter.WriteElementString("ChunkCount", If(index > 0, MetaArray(index - 1), "0"))
                                 xmlWriter.WriteEndElement()
-                            Else
-                                xmlWriter.WriteStartElement("LoneID")
-                                xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
-                                xmlWriter.WriteElementString("Tagclass", HaloMap.tag(LocateID(MetaArray(index))).tagClass)
-                                xmlWriter.WriteElementString("Filename", HaloMap.tag(LocateID(MetaArray(index))).filePath)
-                                xmlWriter.WriteEndElement()
+                            End If
+                        Else
+                            If IsIDPresent(MetaArray(index)) Then
+                                ' In other versions, the class word sits three words before the ID.
+                                strWriter = If(index >= 3, MetaArray(index - 3), "0")
+                                If HaloMap.IsTag(ConvertToString(strWriter)) Then
+                                    xmlWriter.WriteStartElement("Dependency")
+                                    xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
+                                    xmlWriter.WriteElementString("Tagclass", HaloMap.tag(LocateID(MetaArray(index))).tagClass)
+                                    xmlWriter.WriteElementString("Filename", HaloMap.tag(LocateID(MetaArray(index))).filePath)
+                                    xmlWriter.WriteEndElement()
+                                Else
+                                    xmlWriter.WriteStartElement("LoneID")
+                                    xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
+                                    xmlWriter.WriteElementString("Tagclass", HaloMap.tag(LocateID(MetaArray(index))).tagClass)
+                                    xmlWriter.WriteElementString("Filename", HaloMap.tag(LocateID(MetaArray(index))).filePath)
+                                    xmlWriter.WriteEndElement()
+                                End If
                             End If
                         End If
                     End If
                 End If
-            End If
-        Next
-        xmlWriter.WriteEndElement()
-        xmlWriter.WriteEndDocument()
-        xmlWriter.Close()
-        xmlWriter = Nothing
+            Next
+            xmlWriter.WriteEndElement()
+            xmlWriter.WriteEndDocument()
+            xmlWriter.Close()
+            xmlWriter = Nothing
+        Finally
+            ' An error while writing still closes both files; on success they are closed above.
+            If BW IsNot Nothing Then BW.Close()
+            If xmlWriter IsNot Nothing Then xmlWriter.Close()
+        End Try
         ' The recursive pass reads back the XML it just wrote. ChildNodes(1) and ChildNodes(2)
         ' rely on the element order Location, Tagclass, Filename.
         If recursive = True Then
@@ -316,74 +331,79 @@ Partial Public Class MainForm
     ''' </summary>
     Public Function InjectMeta(ByVal tag As Integer, ByVal fileName As String) As Boolean
         Dim BR As New BinaryReader(New FileStream(fileName, FileMode.Open))
-        Dim FS As New FileStream(HaloMap.mapSelection, FileMode.Open)
-        Dim BW As New BinaryWriter(FS)
-        Dim metaInBytes(BR.BaseStream.Length - 1) As Byte
-        metaInBytes = BR.ReadBytes(BR.BaseStream.Length)
-        Dim success As Boolean
-        If File.Exists(fileName & ".xml") Then
-            Dim xmlReader As New XmlDocument
-            Dim xmlNode As XmlNode
-            Dim injectAmount As Integer                             'Location to inject in bytes to cast signed long to byte
-            Dim origAmount As Integer                               'Location from inside map in bytes to cast signed long to byte
-            Dim strDependencyIdentifier As String                   'Dependency TagID
-            Dim strDependencyFilename As String                     'Dependency Filename
-            Dim strDependencyTagclass As String                     'Dependency Tag Class
-            Dim translation As String                               'Null string made for storing injection offsets
-            xmlReader.Load(fileName & ".xml")
-            For Each xmlNode In xmlReader.SelectNodes("/Data/*")
-                Select Case xmlNode.Name
-                    Case "Reflexive"
-                        ' Children are read by position: 0 is Location and 1 is Translation.
-                        ' ChunkCount is not used.
-                        injectAmount = HexToDec(xmlNode.ChildNodes(0).InnerText)
-                        origAmount = HexToDec(xmlNode.ChildNodes(1).InnerText)
-                        ' This reverses the extraction math: metaOffset plus Translation plus
-                        ' mapMagic, so the pointer follows the tag's current offset.
-                        translation = Hex(Unsigned(HaloMap.tag(tag).metaOffset + origAmount + HaloMap.mapMagic))
-                        ' On an eight-digit hex string, characters 7-8 are the low byte.
-                        ' "1A2B3C4D" is stored as 4D 3C 2B 1A, the same little-endian order
-                        ' BinaryWriter used at extraction.
-                        metaInBytes(injectAmount) = Val("&H" & Mid(translation, 7, 2))
-                        metaInBytes(injectAmount + 1) = Val("&H" & Mid(translation, 5, 2))
-                        metaInBytes(injectAmount + 2) = Val("&H" & Mid(translation, 3, 2))
-                        metaInBytes(injectAmount + 3) = Val("&H" & Mid(translation, 1, 2))
-                    Case "Dependency", "LoneID"
-                        injectAmount = HexToDec(xmlNode.ChildNodes(0).InnerText)
-                        strDependencyTagclass = xmlNode.ChildNodes(1).InnerText
-                        strDependencyFilename = xmlNode.ChildNodes(2).InnerText
-                        ' The ID is looked up by class and filename in this map rather than taken
-                        ' from the file. No match returns -1, so FF FF FF FF is written.
-                        strDependencyIdentifier = Hex(LocateByMoreStuff(strDependencyTagclass, strDependencyFilename))
-                        metaInBytes(injectAmount) = Val("&H" & Mid(strDependencyIdentifier, 7, 2))
-                        metaInBytes(injectAmount + 1) = Val("&H" & Mid(strDependencyIdentifier, 5, 2))
-                        metaInBytes(injectAmount + 2) = Val("&H" & Mid(strDependencyIdentifier, 3, 2))
-                        metaInBytes(injectAmount + 3) = Val("&H" & Mid(strDependencyIdentifier, 1, 2))
-                End Select
-            Next
-        End If
-        ' The map has no room beyond the original allocation, so larger data is refused and the
-        ' map is left unchanged.
-        If metaInBytes.Length > HaloMap.tag(tag).metaSize Then 'Check if new data is bigger than allocated data.
-            MsgBox("The meta being injected is bigger than the orriginal meta", MsgBoxStyle.Information, "Inject Meta")
-            success = False
-        Else
-            Dim LoadByte As Byte = &H0
-            BW.Seek(HaloMap.tag(tag).metaOffset, SeekOrigin.Begin)
-            BW.Write(metaInBytes, 0, metaInBytes.Length)
-            ' Zero-padding overwrites leftover bytes of the old meta. For example, 0xF0 bytes into
-            ' a 0x100 slot adds 16 zeros.
-            If metaInBytes.Length < HaloMap.tag(tag).metaSize Then
-                For index As Integer = 1 To HaloMap.tag(tag).metaSize - metaInBytes.Length
-                    BW.Write(LoadByte)
+        Dim FS As FileStream = Nothing
+        Dim BW As BinaryWriter = Nothing
+        Try
+            FS = New FileStream(HaloMap.mapSelection, FileMode.Open)
+            BW = New BinaryWriter(FS)
+            Dim metaInBytes(BR.BaseStream.Length - 1) As Byte
+            metaInBytes = BR.ReadBytes(BR.BaseStream.Length)
+            Dim success As Boolean
+            If File.Exists(fileName & ".xml") Then
+                Dim xmlReader As New XmlDocument
+                Dim xmlNode As XmlNode
+                Dim injectAmount As Integer                             'Location to inject in bytes to cast signed long to byte
+                Dim origAmount As Integer                               'Location from inside map in bytes to cast signed long to byte
+                Dim strDependencyIdentifier As String                   'Dependency TagID
+                Dim strDependencyFilename As String                     'Dependency Filename
+                Dim strDependencyTagclass As String                     'Dependency Tag Class
+                Dim translation As String                               'Null string made for storing injection offsets
+                xmlReader.Load(fileName & ".xml")
+                For Each xmlNode In xmlReader.SelectNodes("/Data/*")
+                    Select Case xmlNode.Name
+                        Case "Reflexive"
+                            ' Children are read by position: 0 is Location and 1 is Translation.
+                            ' ChunkCount is not used.
+                            injectAmount = HexToDec(xmlNode.ChildNodes(0).InnerText)
+                            origAmount = HexToDec(xmlNode.ChildNodes(1).InnerText)
+                            ' This reverses the extraction math: metaOffset plus Translation plus
+                            ' mapMagic, so the pointer follows the tag's current offset.
+                            translation = Hex(Unsigned(HaloMap.tag(tag).metaOffset + origAmount + HaloMap.mapMagic)).PadLeft(8, "0"c)
+                            ' The hex string is padded to eight digits, so characters 7-8 are the low byte.
+                            ' "1A2B3C4D" is stored as 4D 3C 2B 1A, the same little-endian order
+                            ' BinaryWriter used at extraction.
+                            metaInBytes(injectAmount) = Val("&H" & Mid(translation, 7, 2))
+                            metaInBytes(injectAmount + 1) = Val("&H" & Mid(translation, 5, 2))
+                            metaInBytes(injectAmount + 2) = Val("&H" & Mid(translation, 3, 2))
+                            metaInBytes(injectAmount + 3) = Val("&H" & Mid(translation, 1, 2))
+                        Case "Dependency", "LoneID"
+                            injectAmount = HexToDec(xmlNode.ChildNodes(0).InnerText)
+                            strDependencyTagclass = xmlNode.ChildNodes(1).InnerText
+                            strDependencyFilename = xmlNode.ChildNodes(2).InnerText
+                            ' The ID is looked up by class and filename in this map rather than taken
+                            ' from the file. No match returns -1, so FF FF FF FF is written.
+                            strDependencyIdentifier = Hex(LocateByMoreStuff(strDependencyTagclass, strDependencyFilename)).PadLeft(8, "0"c)
+                            metaInBytes(injectAmount) = Val("&H" & Mid(strDependencyIdentifier, 7, 2))
+                            metaInBytes(injectAmount + 1) = Val("&H" & Mid(strDependencyIdentifier, 5, 2))
+                            metaInBytes(injectAmount + 2) = Val("&H" & Mid(strDependencyIdentifier, 3, 2))
+                            metaInBytes(injectAmount + 3) = Val("&H" & Mid(strDependencyIdentifier, 1, 2))
+                    End Select
                 Next
             End If
-            success = True
-        End If
-        FS.Close() : FS = Nothing
-        BR.Close() : BR = Nothing
-        BW.Close() : BW = Nothing
-        Return success
+            ' The map has no room beyond the original allocation, so larger data is refused and the
+            ' map is left unchanged.
+            If metaInBytes.Length > HaloMap.tag(tag).metaSize Then 'Check if new data is bigger than allocated data.
+                MsgBox("The meta being injected is bigger than the orriginal meta", MsgBoxStyle.Information, "Inject Meta")
+                success = False
+            Else
+                Dim LoadByte As Byte = &H0
+                BW.Seek(HaloMap.tag(tag).metaOffset, SeekOrigin.Begin)
+                BW.Write(metaInBytes, 0, metaInBytes.Length)
+                ' Zero-padding overwrites leftover bytes of the old meta. For example, 0xF0 bytes into
+                ' a 0x100 slot adds 16 zeros.
+                If metaInBytes.Length < HaloMap.tag(tag).metaSize Then
+                    For index As Integer = 1 To HaloMap.tag(tag).metaSize - metaInBytes.Length
+                        BW.Write(LoadByte)
+                    Next
+                End If
+                success = True
+            End If
+            Return success
+        Finally
+            If FS IsNot Nothing Then FS.Close() : FS = Nothing
+            BR.Close() : BR = Nothing
+            If BW IsNot Nothing Then BW.Close() : BW = Nothing
+        End Try
     End Function
     Function HexToDec(ByVal strHex As String) As Long
         ' Expects the "0x" prefix that ExtractMeta writes, since the first two characters are

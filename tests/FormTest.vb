@@ -46,8 +46,8 @@ Public MustInherit Class FormTest
     ''' <summary>
     ''' Opens a new test map as File > Open Map does once its dialog has given the file.
     ''' </summary>
-    Protected Sub OpenMap(ByVal version As Integer)
-        map = New TestMap(version)
+    Protected Sub OpenMap(ByVal version As Integer, Optional ByVal address As Integer = TestMap.Halo1Address)
+        map = New TestMap(version, address)
         map.Save(MapFile)
         form.HaloMap.mapSelection = MapFile
         form.allTagsSelected = New Integer(0) {}

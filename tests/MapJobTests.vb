@@ -186,6 +186,16 @@ Public Class MapJobTests
         Assert.That(xml.SelectSingleNode("/Data/Dependency/Location").InnerText, [Is].EqualTo(If(map.Halo2, "0x4", "0xC")))
         Assert.That(xml.SelectSingleNode("/Data/LoneID/Filename").InnerText, [Is].EqualTo(TestMap.Paths(TestMap.Scope)))
         Assert.That(xml.SelectSingleNode("/Data/Reflexive/Translation").InnerText, [Is].EqualTo(If(map.Halo2, "0x20", "0x30")))
+        ' A pointer into the tag's own meta as its first word has no chunk count before it.
+        Using w As New BinaryWriter(File.OpenWrite(MapFile))
+            w.Seek(map.MetaOffset(TestMap.Bitmap), SeekOrigin.Begin)
+            w.Write(map.MetaOffset(TestMap.Bitmap) + 8 + map.Magic)
+        End Using
+        Using stream As New FileStream(MapFile, FileMode.Open)
+            form.ExtractMeta(TestMap.Bitmap, meta, "rifle.bitm.meta", False, stream, False)
+        End Using
+        xml.Load(meta & ".xml")
+        Assert.That(xml.SelectSingleNode("/Data/Reflexive/Location").InnerText & xml.SelectSingleNode("/Data/Reflexive/ChunkCount").InnerText, [Is].EqualTo("0x00"))
     End Sub
 
     <TestCase(8), TestCase(7)>
@@ -202,9 +212,9 @@ Public Class MapJobTests
         Assert.That(File.Exists(Path.Combine(rifle, "bitmaps", "rifle.bitm.meta.xml")))
     End Sub
 
-    <TestCase(8), TestCase(7)>
-    Public Sub InjectMetaFixesPointersAndIDsAndRefusesLargerMeta(ByVal version As Integer)
-        OpenMap(version)
+    <TestCase(8), TestCase(7), TestCase(7, &H1000028)>
+    Public Sub InjectMetaFixesPointersAndIDsAndRefusesLargerMeta(ByVal version As Integer, Optional ByVal address As Integer = TestMap.Halo1Address)
+        OpenMap(version, address)
         SelectTag(TestMap.Weapon)
         Dim original() As Byte = File.ReadAllBytes(MapFile)
         Dim meta As String = Path.Combine(folder, "rifle.weap.meta")

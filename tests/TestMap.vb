@@ -4,6 +4,8 @@
 ''' bitmap and one reflexive, the two bitmaps, the BSP, and a color table with two colors.
 ''' </summary>
 Public Class TestMap
+    ''' <summary>The address of a Halo 1 map's tag array, from which its magic follows.</summary>
+    Public Const Halo1Address As Integer = &H40440028
     Public Const Globals As Integer = 1, Scenario As Integer = 2, Weapon As Integer = 3, Bitmap As Integer = 4, Scope As Integer = 5, Bsp As Integer = 6, Colors As Integer = 7
     Public Shared ReadOnly Classes() As String = {"", "matg", "scnr", "weap", "bitm", "bitm", "sbsp", "colo"}
     Public Shared ReadOnly Paths() As String = {"", "globals\globals", "scenarios\test\test", "objects\weapons\rifle\rifle", "objects\weapons\rifle\bitmaps\rifle", "objects\weapons\rifle\bitmaps\scope", "scenarios\test\test_bsp", "ui\colors"}
@@ -19,12 +21,12 @@ Public Class TestMap
         Return CInt(&HE1740000L + (n - 1) * &H10001L - &H100000000L)
     End Function
 
-    Public Sub New(ByVal version As Integer)
+    Public Sub New(ByVal version As Integer, Optional ByVal address As Integer = Halo1Address)
         Halo2 = (version = 8)
         ColorsMain = If(Halo2, 8, 12)
         MetaSize = {0, 48, If(Halo2, 604, 1488), If(Halo2, 48, 64), 16, 16, 32, ColorsMain + 96}
         PutClass(0, "head") : Put(4, version) : PutClass(&H7FC, "foot")
-        If Halo2 Then WriteHalo2Index() Else WriteHalo1Index()
+        If Halo2 Then WriteHalo2Index() Else WriteHalo1Index(address)
 
         Dim g As Integer = MetaOffset(Globals)
         w.Seek(g, SeekOrigin.Begin) : w.Write(1.5F) : w.Write(7) : w.Write(3S) : w.Write(1S) : w.Write(5)
@@ -84,11 +86,11 @@ Public Class TestMap
         TagDataEnd = pos
     End Sub
 
-    Private Sub WriteHalo1Index()
+    Private Sub WriteHalo1Index(ByVal address As Integer)
         PutText(&H20, "testmap") : PutText(&H40, "01.00.00.0564") : Put(&H60, 1)
         MetaOffset(Bsp) = 2048
         IndexOffset = 2048 + 32
-        Magic = &H40440028 - (IndexOffset + 40)
+        Magic = address - (IndexOffset + 40)
         Put(&H10, IndexOffset) : Put(IndexOffset, IndexOffset + 40 + Magic) : Put(IndexOffset + 4, ID(Scenario))
         Put(IndexOffset + &HC, 7) : PutClass(IndexOffset + &H24, "tags")
         Dim pos As Integer = IndexOffset + 40 + 7 * 32
