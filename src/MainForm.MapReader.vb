@@ -74,7 +74,6 @@ Partial Public Class MainForm
         ' this tree.
         PopulateTreeTags() ' populates treeView with tag info
 
-        Dim extags(HaloMap.tagCount) As String
         For count As Integer = 0 To HaloMap.ExistingTags.Length - 1
             cmbTagClass.Items.Add(HaloMap.ExistingTags(count))
             cmbSwapTagClass.Items.Add(HaloMap.ExistingTags(count))
@@ -163,12 +162,12 @@ Partial Public Class MainForm
         treTagInfo.Nodes.Add(tagInfo)
 
         ' Any other SortTagsBy value leaves only the root node.
-        If SortTagsBy = "TagClass" Then Call FillTree1()
-        If SortTagsBy = "TagPath" Then Call FillTree2()
+        If SortTagsBy = "TagClass" Then Call FillTreeByClass()
+        If SortTagsBy = "TagPath" Then Call FillTreeByPath()
         treTagInfo.Nodes.Item(0).Expand()
     End Function
 
-    Public Function FillTree1()
+    Public Function FillTreeByClass()
         Dim tagInfo As New Windows.Forms.TreeNode
         For classCount As Integer = 0 To HaloMap.ExistingTags.Length - 1
             ' DoEvents keeps the window responsive while the tree fills. It also lets other UI
@@ -182,13 +181,13 @@ Partial Public Class MainForm
         Next
     End Function
 
-    Public Function FillTree2()
+    Public Function FillTreeByPath()
         Dim Table As New Hashtable
         Dim Paths As Hashtable = New Hashtable
         Dim pathNode As Windows.Forms.TreeNode = New Windows.Forms.TreeNode
-        Dim blah As String
-        Dim blah3 As Integer
-        Dim configureDirectory() As String
+        Dim nodeText As String
+        Dim nodeTag As Integer
+        Dim pathParts() As String
 
         ' This is the one that sorts the tags by path
         For i As Integer = 1 To HaloMap.tagCount
@@ -196,32 +195,32 @@ Partial Public Class MainForm
             Windows.Forms.Application.DoEvents()
             ' Tags are read from index 1 to tagCount. For example, "objects\weapons\rifle" with
             ' class "weap" gives the nodes "objects", "weapons" and "rifle.weap".
-            configureDirectory = Split(HaloMap.tag(i).filePath, "\")
+            pathParts = Split(HaloMap.tag(i).filePath, "\")
 
             ' Table is a nested Hashtable that mirrors the folder nodes, with each key mapping to
             ' a Hashtable of its children. Paths goes back to the top for each tag.
             Paths = Table
             pathNode = treTagInfo.Nodes.Item(0)
-            For j As Integer = 0 To configureDirectory.Length - 1
-                If j = configureDirectory.Length - 1 Then
-                    blah = configureDirectory(j) & "." & HaloMap.tag(i).tagClass
-                    blah3 = i
+            For j As Integer = 0 To pathParts.Length - 1
+                If j = pathParts.Length - 1 Then
+                    nodeText = pathParts(j) & "." & HaloMap.tag(i).tagClass
+                    nodeTag = i
                 Else
-                    blah = configureDirectory(j)
-                    blah3 = -1
+                    nodeText = pathParts(j)
+                    nodeTag = -1
                 End If
 
                 ' A second tag with the same path and class adds no node, so only the first tag's
                 ' index is reachable from the tree.
-                If Paths.ContainsKey(blah) = False Then
-                    pathNode.Nodes.Add(NewFolderNode(blah, blah3))
-                    Paths.Add(blah, New Hashtable)
+                If Paths.ContainsKey(nodeText) = False Then
+                    pathNode.Nodes.Add(NewFolderNode(nodeText, nodeTag))
+                    Paths.Add(nodeText, New Hashtable)
                 End If
 
                 ' The node is looked up by its text among the current node's children. It exists
                 ' here because it was either just added or already recorded in Paths.
-                pathNode = FindPathNode(blah, pathNode)
-                Paths = Paths(blah)
+                pathNode = FindPathNode(nodeText, pathNode)
+                Paths = Paths(nodeText)
             Next j
         Next i
     End Function
@@ -230,10 +229,10 @@ Partial Public Class MainForm
     ''' Folder nodes get Tag -1, and leaf nodes get the tag index.
     ''' </summary>
     Public Function NewFolderNode(path As String, tag As Integer)
-        Dim Chede As New Windows.Forms.TreeNode
-        Chede.Tag = tag
-        Chede.Text = path
-        Return Chede
+        Dim folderNode As New Windows.Forms.TreeNode
+        folderNode.Tag = tag
+        folderNode.Text = path
+        Return folderNode
     End Function
 
     Public Function FindPathNode(path As String, curNode As Windows.Forms.TreeNode)
