@@ -70,7 +70,7 @@ Partial Public Class MainForm
         End If
 
         '/// STEP 3 IS TO LOAD THE PLUGIN IF EXISTS
-        Dim plugVersion As String
+        Dim pluginFolder As String
         ' If the path has no backslash, LastIndexOf returns -1 and the whole path is kept.
         Dim TagFileName As String = HaloMap.tag(curPosition).filePath.Substring(HaloMap.tag(curPosition).filePath.LastIndexOf("\") + 1)
         Dim curTagType As String = HaloMap.tag(curPosition).tagClass
@@ -79,25 +79,25 @@ Partial Public Class MainForm
             ' not allowed in Windows file names.
             If curTagType = "<fx>" Then curTagType = "-fx-"
             If curTagType = "sfx+" Then curTagType = "sfx-"
-            plugVersion = "Plugins\Halo2\"
+            pluginFolder = "Plugins\Halo2\"
         Else
-            plugVersion = "Plugins\Halo1\"
+            pluginFolder = "Plugins\Halo1\"
         End If
         StatusLabel.Text = "Status: Loading Plugin"
         ' Map type 2 uses its own matg plugin file.
         If HaloMap.mapType = 2 And curTagType = "matg" Then curTagType = "matg-mm"
         ' Single-player maps prefer a "-sp" plugin when one exists and fall back to the plain
         ' class file otherwise.
-        If HaloMap.mapType = 0 And File.Exists(Application.StartupPath & "\" & plugVersion & curTagType & "-sp.xml") Then curTagType = curTagType & "-sp"
+        If HaloMap.mapType = 0 And File.Exists(Application.StartupPath & "\" & pluginFolder & curTagType & "-sp.xml") Then curTagType = curTagType & "-sp"
         ' The old plugin controls are disposed, which also takes them off the panel.
         While pnlMetaEditor.Controls.Count > 0 : pnlMetaEditor.Controls(0).Dispose() : End While
         ' A plugin is only used when its file exists and the tag has meta. Otherwise the panel is
         ' emptied and PluginLoaded is cleared.
-        If File.Exists(Application.StartupPath & "\" & plugVersion & curTagType & ".xml") And HaloMap.tag(curPosition).metaSize > 0 Then
+        If File.Exists(Application.StartupPath & "\" & pluginFolder & curTagType & ".xml") And HaloMap.tag(curPosition).metaSize > 0 Then
             pnlMetaEditor.Controls.Clear()
             ' These three calls must run in this order. LoadPlugin rebuilds plugin_struct,
             ' ReadTagForPlugin fills its data, and LoadPluginUI builds controls from both.
-            LoadPlugin(Application.StartupPath & "\" & plugVersion & curTagType & ".xml")
+            LoadPlugin(Application.StartupPath & "\" & pluginFolder & curTagType & ".xml")
 
             '/// STEP 4 IS TO READ TAG DATA FOR PLUGIN
             ReadTagForPlugin()
@@ -135,16 +135,15 @@ Partial Public Class MainForm
         Dim struct As XmlNodeList = XMLDOC.GetElementsByTagName("struct")
         ReDim Me.plugin_struct(struct.Count - 1)
         For j As Integer = 0 To struct.Count - 1
-            Dim root(struct.Count) As XmlNodeList
-            root(j) = struct(j).ChildNodes
+            Dim structNodes As XmlNodeList = struct(j).ChildNodes
 
-            Me.plugin_struct(j).name = root(j).ItemOf(0).InnerText
-            Me.plugin_struct(j).size = Val(root(j).ItemOf(1).InnerText)
+            Me.plugin_struct(j).name = structNodes.ItemOf(0).InnerText
+            Me.plugin_struct(j).size = Val(structNodes.ItemOf(1).InnerText)
             ' Two children are taken up by name and size. A struct with only those two gets an
             ' empty values array.
-            ReDim Me.plugin_struct(j).values(root(j).Count - 3)
-            For i As Integer = 0 To root(j).Count - 3
-                Dim fields As XmlNodeList = root(j).ItemOf(i + 2).ChildNodes
+            ReDim Me.plugin_struct(j).values(structNodes.Count - 3)
+            For i As Integer = 0 To structNodes.Count - 3
+                Dim fields As XmlNodeList = structNodes.ItemOf(i + 2).ChildNodes
                 Me.plugin_struct(j).values(i).type = fields.Item(0).InnerText
                 ' The offset text is read as hex after skipping its first two characters. For
                 ' example, "0x1C" becomes 28. Text that is not hex after those two characters
@@ -222,7 +221,6 @@ Partial Public Class MainForm
     End Function
 
     Public Function LoadPluginUI()
-        Dim lblSize As Integer = 2
         Dim ctrlX, ctrlY, optX, optY As Integer
         Dim i, j, k As Integer
         Dim CurYpos As Integer = 0
@@ -247,9 +245,9 @@ Partial Public Class MainForm
                 AddHandler cmbReflexive.Click, AddressOf SetUserDidIt
                 ' The combo lists indices 0 to count - 1 of the reflexive in the first struct that
                 ' has this struct's name. If no reflexive matches, the combo is left empty.
-                For duby As Integer = 0 To Me.plugin_struct(0).values.Length - 1
-                    If Me.plugin_struct(j).name = Me.plugin_struct(0).values(duby).name And Me.plugin_struct(0).values(duby).type = "reflexive" Then
-                        For x As Integer = 0 To Me.plugin_struct(0).values(duby).count - 1
+                For valueIndex As Integer = 0 To Me.plugin_struct(0).values.Length - 1
+                    If Me.plugin_struct(j).name = Me.plugin_struct(0).values(valueIndex).name And Me.plugin_struct(0).values(valueIndex).type = "reflexive" Then
+                        For x As Integer = 0 To Me.plugin_struct(0).values(valueIndex).count - 1
                             cmbReflexive.Items.Add(x)
                         Next
                     End If
