@@ -23,7 +23,7 @@ Partial Public Class MainForm
                 ' Keeps the window responding during long meta scans. Events, including edits, can
                 ' run inside this loop.
                 Application.DoEvents()
-                Dim kond As Integer
+                Dim reflexiveCount As Integer
                 ' The two branches differ only in where the class is read from: one word back for
                 ' version 8, three words back otherwise.
                 If (HaloMap.version = 8) Then
@@ -36,11 +36,11 @@ Partial Public Class MainForm
                             ' own meta. The upper bound is inclusive.
                             If tmpOffLoc >= HaloMap.tag(curPosition).metaOffset And tmpOffLoc <= HaloMap.tag(curPosition).metaOffset + HaloMap.tag(curPosition).metaSize Then
                                 If RadReflexives.Checked = True Then
-                                    ' kond numbers the reflexives from 1 in the order they are
-                                    ' found in the meta.
-                                    kond += 1
+                                    ' reflexiveCount numbers the reflexives from 1 in the order
+                                    ' they are found in the meta.
+                                    reflexiveCount += 1
                                     Dim LVitem As New ListViewItem
-                                    LVitem.Text = "Reflexive" & kond & " - " & tmpOffLoc
+                                    LVitem.Text = "Reflexive" & reflexiveCount & " - " & tmpOffLoc
                                     ' The stored offset is that of the word before the matched
                                     ' one. For example, metaOffset 1000 and i 5 give 1016.
                                     LVitem.Tag = HaloMap.tag(curPosition).metaOffset + (i - 1) * 4
@@ -79,9 +79,9 @@ Partial Public Class MainForm
                         If FindIfOffset(curOpenMeta(i)) = True Then
                             If tmpOffLoc >= HaloMap.tag(curPosition).metaOffset And tmpOffLoc <= HaloMap.tag(curPosition).metaOffset + HaloMap.tag(curPosition).metaSize Then
                                 If RadReflexives.Checked = True Then
-                                    kond += 1
+                                    reflexiveCount += 1
                                     Dim LVitem As New ListViewItem
-                                    LVitem.Text = "Reflexive" & kond & " - " & tmpOffLoc
+                                    LVitem.Text = "Reflexive" & reflexiveCount & " - " & tmpOffLoc
                                     LVitem.Tag = HaloMap.tag(curPosition).metaOffset + (i - 1) * 4
                                     lstDependencies.Items.Add(LVitem)
                                 End If
@@ -169,11 +169,11 @@ Partial Public Class MainForm
             curFileStream = New FileStream(HaloMap.mapSelection, FileMode.Open)
             Dim reader As New BinaryReader(curFileStream)
             reader.BaseStream.Position = HaloMap.tag(curPosition).metaOffset
-            Dim u As Long = CLng(HaloMap.tag(curPosition).metaSize / 4)
-            ReDim curOpenMeta(0 To u - 1)
+            Dim wordCount As Long = CLng(HaloMap.tag(curPosition).metaSize / 4)
+            ReDim curOpenMeta(0 To wordCount - 1)
             ReDim curBytes(0 To HaloMap.tag(curPosition).metaSize - 1)
             Dim q As Integer
-            For i As Integer = 0 To u - 1
+            For i As Integer = 0 To wordCount - 1
                 Application.DoEvents()
                 q = i * 4 'offset for hex Array :D
                 curOpenMeta(i) = reader.ReadInt32
