@@ -8,14 +8,14 @@ Partial Public Class MainForm
     ''' field layout of the plugin entry with the same name.
     ''' </summary>
     Public Function WriteReflexive(ByVal type As String, ByVal num As Integer)
-        Dim br As BinaryWriter
+        Dim bw As BinaryWriter
         ' Open the file for writing
         Dim fs As FileStream = New FileStream(HaloMap.mapSelection, FileMode.Open)
-        br = New BinaryWriter(fs)
+        bw = New BinaryWriter(fs)
         Try
 
             Dim startOffset
-            Dim curTagClass
+            Dim reflexID
             ' If more than one value has this name, the last one wins; the same holds for the class
             ' lookup below.
             For i = 0 To plugin_struct(0).values.Length - 1
@@ -26,7 +26,7 @@ Partial Public Class MainForm
 
             For i = 0 To plugin_struct.Length - 1
                 If plugin_struct(i).name = type Then
-                    curTagClass = i
+                    reflexID = i
                 End If
             Next
 
@@ -35,17 +35,17 @@ Partial Public Class MainForm
 
             ' Records sit back to back, so with a 0x20-byte record, num = 3 starts 96 bytes past the
             ' block start and num = 0 is the block start itself.
-            startOffset = startOffset + (num * plugin_struct(curTagClass).size)
+            startOffset = startOffset + (num * plugin_struct(reflexID).size)
 
             Dim j As Integer
 
-            For i = 0 To plugin_struct(curTagClass).values.Length - 1
-                br.BaseStream.Seek(startOffset + CInt(plugin_struct(curTagClass).values(i).offset), SeekOrigin.Begin)
+            For i = 0 To plugin_struct(reflexID).values.Length - 1
+                bw.BaseStream.Seek(startOffset + plugin_struct(reflexID).values(i).offset, SeekOrigin.Begin)
 
-                Select Case plugin_struct(curTagClass).values(i).type
+                Select Case plugin_struct(reflexID).values(i).type
                     Case "float"
-                        Dim data_Float As Single = plugin_struct(curTagClass).values(i).data
-                        br.Write(data_Float)
+                        Dim data_Float As Single = plugin_struct(reflexID).values(i).data
+                        bw.Write(data_Float)
 
                     Case "string32"
                         Dim data_byte As Byte = 0
@@ -53,10 +53,10 @@ Partial Public Class MainForm
                         ' Positions past the end of the value are written as zero bytes, filling out
                         ' the fixed 32-position field.
                         For j = 0 To 31
-                            If j >= plugin_struct(curTagClass).values(i).data.Length OrElse plugin_struct(curTagClass).values(i).data.Chars(j) Is Nothing Then
-                                br.Write(data_byte)
+                            If j >= plugin_struct(reflexID).values(i).data.Length OrElse plugin_struct(reflexID).values(i).data.Chars(j) Is Nothing Then
+                                bw.Write(data_byte)
                             Else
-                                br.Write(plugin_struct(curTagClass).values(i).data.Chars(j))
+                                bw.Write(plugin_struct(reflexID).values(i).data.Chars(j))
                             End If
                         Next
 
@@ -64,37 +64,37 @@ Partial Public Class MainForm
                         Dim data_byte As Byte = 0
 
                         For j = 0 To 255
-                            If j >= plugin_struct(curTagClass).values(i).data.Length OrElse plugin_struct(curTagClass).values(i).data.Chars(j) Is Nothing Then
-                                br.Write(data_byte)
+                            If j >= plugin_struct(reflexID).values(i).data.Length OrElse plugin_struct(reflexID).values(i).data.Chars(j) Is Nothing Then
+                                bw.Write(data_byte)
                             Else
-                                br.Write(plugin_struct(curTagClass).values(i).data.Chars(j))
+                                bw.Write(plugin_struct(reflexID).values(i).data.Chars(j))
                             End If
                         Next
 
                     Case "unicode64"
-                        WriteUnicodeString(br, plugin_struct(curTagClass).values(i).data, 32)
+                        WriteUnicodeString(bw, plugin_struct(reflexID).values(i).data, 32)
 
                     Case "unicode256"
-                        WriteUnicodeString(br, plugin_struct(curTagClass).values(i).data, 128)
+                        WriteUnicodeString(bw, plugin_struct(reflexID).values(i).data, 128)
 
                     Case "id32", "integer"
-                        Dim data_int As Integer = plugin_struct(curTagClass).values(i).data
-                        br.Write(data_int)
+                        Dim data_int As Integer = plugin_struct(reflexID).values(i).data
+                        bw.Write(data_int)
 
                     Case "short", "id16"
-                        Dim data_short As Short = plugin_struct(curTagClass).values(i).data
-                        br.Write(data_short)
+                        Dim data_short As Short = plugin_struct(reflexID).values(i).data
+                        bw.Write(data_short)
 
                     Case "bitmask32"
-                        Dim bitmasktoint As Integer = plugin_struct(curTagClass).values(i).data.ToInt
-                        br.Write(bitmasktoint)
+                        Dim bitmasktoint As Integer = plugin_struct(reflexID).values(i).data.ToInt
+                        bw.Write(bitmasktoint)
 
                 End Select
             Next
 
         Finally
-            br.Close()
-            br = Nothing
+            bw.Close()
+            bw = Nothing
             fs.Close()
             fs = Nothing
         End Try
@@ -102,15 +102,15 @@ Partial Public Class MainForm
 
     Public Function WriteTag()
 
-        Dim br As BinaryWriter
+        Dim bw As BinaryWriter
         ' Open the file for writing
         Dim fs As FileStream = New FileStream(HaloMap.mapSelection, FileMode.Open)
-        br = New BinaryWriter(fs)
+        bw = New BinaryWriter(fs)
         Try
 
             For i = 0 To plugin_struct(0).values.Length - 1
                 ' Offsets in plugin_struct(0) are relative to the start of the selected tag's meta.
-                br.BaseStream.Seek(HaloMap.tag(curPosition).metaOffset + plugin_struct(0).values(i).offset, SeekOrigin.Begin)
+                bw.BaseStream.Seek(HaloMap.tag(curPosition).metaOffset + plugin_struct(0).values(i).offset, SeekOrigin.Begin)
 
                 Select Case plugin_struct(0).values(i).type
                     Case "float"
@@ -122,18 +122,18 @@ Partial Public Class MainForm
                             End If
                         End If
                         Dim data_Float As Single = plugin_struct(0).values(i).data
-                        br.Write(data_Float)
+                        bw.Write(data_Float)
 
                     Case "string32", "string256"
-                        Dim data_byte As String = plugin_struct(0).values(i).data
+                        Dim data_string As String = plugin_struct(0).values(i).data
                         Dim fieldLength As Integer = If(plugin_struct(0).values(i).type = "string32", 32, 256)
-                        br.Write((data_byte & New String(vbNullChar, fieldLength)).ToCharArray(0, fieldLength))
+                        bw.Write((data_string & New String(vbNullChar, fieldLength)).ToCharArray(0, fieldLength))
 
                     Case "unicode64"
-                        WriteUnicodeString(br, plugin_struct(0).values(i).data, 32)
+                        WriteUnicodeString(bw, plugin_struct(0).values(i).data, 32)
 
                     Case "unicode256"
-                        WriteUnicodeString(br, plugin_struct(0).values(i).data, 128)
+                        WriteUnicodeString(bw, plugin_struct(0).values(i).data, 128)
 
                     Case "id32", "integer"
                         If TypeOf plugin_struct(0).values(i).data Is String = True Then
@@ -142,7 +142,7 @@ Partial Public Class MainForm
                             End If
                         End If
                         Dim data_int As Integer = plugin_struct(0).values(i).data
-                        br.Write(data_int)
+                        bw.Write(data_int)
 
                     Case "short", "id16"
                         If TypeOf plugin_struct(0).values(i).data Is String = True Then
@@ -151,7 +151,7 @@ Partial Public Class MainForm
                             End If
                         End If
                         Dim data_short As Short = plugin_struct(0).values(i).data
-                        br.Write(data_short)
+                        bw.Write(data_short)
 
                     Case "reflexive"
                         If TypeOf plugin_struct(0).values(i).data Is String = True Then
@@ -163,19 +163,19 @@ Partial Public Class MainForm
                         ' then the pointer right after it.
                         Dim count As Integer = plugin_struct(0).values(i).count
                         Dim points As Integer = plugin_struct(0).values(i).data
-                        br.Write(count)
-                        br.Write(points)
+                        bw.Write(count)
+                        bw.Write(points)
 
                     Case "bitmask32"
                         Dim bitmasktoint As Integer = plugin_struct(0).values(i).data.ToInt
-                        br.Write(bitmasktoint)
+                        bw.Write(bitmasktoint)
 
                 End Select
             Next
 
         Finally
-            br.Close()
-            br = Nothing
+            bw.Close()
+            bw = Nothing
             fs.Close()
             fs = Nothing
         End Try
@@ -397,7 +397,7 @@ Partial Public Class MainForm
 
     Public Function SaveDependencyChanges()
         ' A class and path that no tag has are refused before anything is written.
-        If cmbSwapDependency.Text <> "Null" AndAlso LocateByStuff(cmbSwapTagClass.Text, cmbSwapDependency.Text) = -1 Then
+        If cmbSwapDependency.Text <> "Null" AndAlso LocateByClassAndPath(cmbSwapTagClass.Text, cmbSwapDependency.Text) = -1 Then
             MsgBox("No " & cmbSwapTagClass.Text & " tag has the path " & cmbSwapDependency.Text, MsgBoxStyle.Information, "Dependency/LonID Swapper")
             Exit Function
         End If
@@ -435,7 +435,7 @@ Partial Public Class MainForm
             End If
 
             If Not cmbSwapDependency.Text = "Null" Then
-                FileChanges.Write(CInt(HaloMap.tag(LocateByStuff(cmbSwapTagClass.Text, cmbSwapDependency.Text)).identifier)) 'Write the identifier in the place of the selected choice in the combobox
+                FileChanges.Write(HaloMap.tag(LocateByClassAndPath(cmbSwapTagClass.Text, cmbSwapDependency.Text)).identifier) 'Write the identifier in the place of the selected choice in the combobox
                 lstDependencies.FocusedItem.Text = (cmbSwapTagClass.Text + " - " + cmbSwapDependency.Text) 'Change the actual name of the item which was changed
             Else
                 ' Write(-1) is a 4-byte Integer, so the null takes the same space as an identifier.
@@ -453,7 +453,7 @@ Partial Public Class MainForm
 
     End Function
 
-    Public Function LocateByStuff(ByVal strDependencyTagClass As String, ByVal strDependencyFilename As String) As Integer
+    Public Function LocateByClassAndPath(ByVal strDependencyTagClass As String, ByVal strDependencyFilename As String) As Integer
         ' Returns the first matching index, counting from 1, or -1 when no tag has both this class
         ' and this path.
         For i As Integer = 1 To HaloMap.tagCount
