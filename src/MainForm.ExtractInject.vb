@@ -87,10 +87,10 @@ Partial Public Class MainForm
         ' Meta is read as 32-bit words, so 0x40 bytes gives 16 words.
         Dim tagSize As Long = HaloMap.tag(curPos).metaSize / 4
         ReDim MetaArray(tagSize - 1)
-        Dim dblData As Long
+        Dim fileOffset As Long
         Dim xmlWriter As XmlTextWriter
         Dim savedLocation As String
-        Dim strWriter As String
+        Dim classText As String
         ' For the current tag, the words come from curOpenMeta instead of the map file when its
         ' length passes this check.
         If curPos = curPosition And curOpenMeta.Length = tagSize - 1 Then
@@ -164,16 +164,16 @@ Partial Public Class MainForm
                     If MetaArray(index) <> 0 And MetaArray(index) <> -1 And MetaArray(index) <> -892679478 Then                  'Metas are arrays of signed longs.
                         ' Subtracting mapMagic turns the stored pointer into a file offset so it can
                         ' be compared with metaOffset.
-                        dblData = MetaArray(index) - HaloMap.mapMagic 'Because data can very easily be very large, conversion to sign magnitude is needed
+                        fileOffset = MetaArray(index) - HaloMap.mapMagic 'Because data can very easily be very large, conversion to sign magnitude is needed
                         If FindIfOffset(MetaArray(index)) = True Then
                             ' Only pointers into this tag's own meta are recorded, with an inclusive
                             ' upper bound. Example: metaOffset 0x1000 and an offset of 0x1080 give
                             ' Translation 0x80.
-                            If dblData >= HaloMap.tag(curPos).metaOffset And dblData <= HaloMap.tag(curPos).metaOffset + HaloMap.tag(curPos).metaSize Then
+                            If fileOffset >= HaloMap.tag(curPos).metaOffset And fileOffset <= HaloMap.tag(curPos).metaOffset + HaloMap.tag(curPos).metaSize Then
                                 xmlWriter.WriteStartElement("Reflexive")
                                 ' Location is a byte offset, so word index 5 is written as 0x14.
                                 xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
-                                Dim translation As Integer = dblData - HaloMap.tag(curPos).metaOffset
+                                Dim translation As Integer = fileOffset - HaloMap.tag(curPos).metaOffset
                                 xmlWriter.WriteElementString("Translation", "0x" & Hex(translation))
                                 ' The chunk count is the word just before the pointer; the first word
                                 ' has none before it, so "0" is written.
@@ -185,12 +185,12 @@ Partial Public Class MainForm
                                 If index > 0 Then
                                     ' In this version, the word before an ID decides whether it is a
                                     ' Dependency or a LoneID.
-                                    strWriter = ConvertToString(MetaArray(index - 1))
+                                    classText = ConvertToString(MetaArray(index - 1))
                                 Else
                                     ' Index 0 has no preceding word, so "0" is checked instead.
-                                    strWriter = 0                   ' Terrible work Around.
+                                    classText = 0                   ' Terrible work Around.
                                 End If
-                                If HaloMap.IsTag(strWriter) Then
+                                If HaloMap.IsTag(classText) Then
                                     xmlWriter.WriteStartElement("Dependency")
                                     xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
                                     xmlWriter.WriteElementString("Tagclass", HaloMap.tag(LocateID(MetaArray(index))).tagClass)
@@ -208,12 +208,12 @@ Partial Public Class MainForm
                     End If
                 Else
                     If MetaArray(index) <> 0 And MetaArray(index) <> -1 And MetaArray(index) <> -892679478 Then                  'Metas are arrays of signed longs.
-                        dblData = MetaArray(index) - HaloMap.mapMagic 'Because data can very easily be very large, conversion to sign magnitude is needed
+                        fileOffset = MetaArray(index) - HaloMap.mapMagic 'Because data can very easily be very large, conversion to sign magnitude is needed
                         If FindIfOffset(MetaArray(index)) = True Then
-                            If dblData >= HaloMap.tag(curPos).metaOffset And dblData <= HaloMap.tag(curPos).metaOffset + HaloMap.tag(curPos).metaSize Then
+                            If fileOffset >= HaloMap.tag(curPos).metaOffset And fileOffset <= HaloMap.tag(curPos).metaOffset + HaloMap.tag(curPos).metaSize Then
                                 xmlWriter.WriteStartElement("Reflexive")
                                 xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
-                                Dim translation As Integer = dblData - HaloMap.tag(curPos).metaOffset
+                                Dim translation As Integer = fileOffset - HaloMap.tag(curPos).metaOffset
                                 xmlWriter.WriteElementString("Translation", "0x" & Hex(translation))
                                 xmlWriter.WriteElementString("ChunkCount", If(index > 0, MetaArray(index - 1), "0"))
                                 xmlWriter.WriteEndElement()
@@ -221,8 +221,8 @@ Partial Public Class MainForm
                         Else
                             If IsIDPresent(MetaArray(index)) Then
                                 ' In other versions, the class word sits three words before the ID.
-                                strWriter = If(index >= 3, MetaArray(index - 3), "0")
-                                If HaloMap.IsTag(ConvertToString(strWriter)) Then
+                                classText = If(index >= 3, MetaArray(index - 3), "0")
+                                If HaloMap.IsTag(ConvertToString(classText)) Then
                                     xmlWriter.WriteStartElement("Dependency")
                                     xmlWriter.WriteElementString("Location", "0x" & Hex(index * 4))
                                     xmlWriter.WriteElementString("Tagclass", HaloMap.tag(LocateID(MetaArray(index))).tagClass)
@@ -270,7 +270,7 @@ Partial Public Class MainForm
                         ' The last slot is always the free one: fill it, then grow the list by
                         ' one.
                         prevExtractedTag(prevExtractedTag.Length - 1) = depFileName & "." & tagClass
-                        ReDim Preserve prevExtractedTag(prevExtractedTag.Length + 1 - 1)
+                        ReDim Preserve prevExtractedTag(prevExtractedTag.Length)
                         tagFileName = HaloMap.tag(foundLocation).filePath.Substring(HaloMap.tag(foundLocation).filePath.LastIndexOf("\") + 1) & "." & HaloMap.tag(foundLocation).tagClass & ".meta"
                         ' The recursive call keeps the original root folder, so every dependency
                         ' is placed by its own tag path.
@@ -336,47 +336,46 @@ Partial Public Class MainForm
         Try
             FS = New FileStream(HaloMap.mapSelection, FileMode.Open)
             BW = New BinaryWriter(FS)
-            Dim metaInBytes(BR.BaseStream.Length - 1) As Byte
-            metaInBytes = BR.ReadBytes(BR.BaseStream.Length)
+            Dim metaInBytes() As Byte = BR.ReadBytes(BR.BaseStream.Length)
             Dim success As Boolean
             If File.Exists(fileName & ".xml") Then
                 Dim xmlReader As New XmlDocument
                 Dim xmlNode As XmlNode
-                Dim injectAmount As Integer                             'Location to inject in bytes to cast signed long to byte
-                Dim origAmount As Integer                               'Location from inside map in bytes to cast signed long to byte
+                Dim injectLocation As Integer                           'Location to inject in bytes to cast signed long to byte
+                Dim translationOffset As Integer                        'Location from inside map in bytes to cast signed long to byte
                 Dim strDependencyIdentifier As String                   'Dependency TagID
                 Dim strDependencyFilename As String                     'Dependency Filename
                 Dim strDependencyTagclass As String                     'Dependency Tag Class
-                Dim translation As String                               'Null string made for storing injection offsets
+                Dim pointerHex As String                                'Null string made for storing injection offsets
                 xmlReader.Load(fileName & ".xml")
                 For Each xmlNode In xmlReader.SelectNodes("/Data/*")
                     Select Case xmlNode.Name
                         Case "Reflexive"
                             ' Children are read by position: 0 is Location and 1 is Translation.
                             ' ChunkCount is not used.
-                            injectAmount = HexToDec(xmlNode.ChildNodes(0).InnerText)
-                            origAmount = HexToDec(xmlNode.ChildNodes(1).InnerText)
+                            injectLocation = HexToDec(xmlNode.ChildNodes(0).InnerText)
+                            translationOffset = HexToDec(xmlNode.ChildNodes(1).InnerText)
                             ' This reverses the extraction math: metaOffset plus Translation plus
                             ' mapMagic, so the pointer follows the tag's current offset.
-                            translation = Hex(Unsigned(HaloMap.tag(tag).metaOffset + origAmount + HaloMap.mapMagic)).PadLeft(8, "0"c)
+                            pointerHex = Hex(Unsigned(HaloMap.tag(tag).metaOffset + translationOffset + HaloMap.mapMagic)).PadLeft(8, "0"c)
                             ' The hex string is padded to eight digits, so characters 7-8 are the low byte.
                             ' "1A2B3C4D" is stored as 4D 3C 2B 1A, the same little-endian order
                             ' BinaryWriter used at extraction.
-                            metaInBytes(injectAmount) = Val("&H" & Mid(translation, 7, 2))
-                            metaInBytes(injectAmount + 1) = Val("&H" & Mid(translation, 5, 2))
-                            metaInBytes(injectAmount + 2) = Val("&H" & Mid(translation, 3, 2))
-                            metaInBytes(injectAmount + 3) = Val("&H" & Mid(translation, 1, 2))
+                            metaInBytes(injectLocation) = Val("&H" & Mid(pointerHex, 7, 2))
+                            metaInBytes(injectLocation + 1) = Val("&H" & Mid(pointerHex, 5, 2))
+                            metaInBytes(injectLocation + 2) = Val("&H" & Mid(pointerHex, 3, 2))
+                            metaInBytes(injectLocation + 3) = Val("&H" & Mid(pointerHex, 1, 2))
                         Case "Dependency", "LoneID"
-                            injectAmount = HexToDec(xmlNode.ChildNodes(0).InnerText)
+                            injectLocation = HexToDec(xmlNode.ChildNodes(0).InnerText)
                             strDependencyTagclass = xmlNode.ChildNodes(1).InnerText
                             strDependencyFilename = xmlNode.ChildNodes(2).InnerText
                             ' The ID is looked up by class and filename in this map rather than taken
                             ' from the file. No match returns -1, so FF FF FF FF is written.
-                            strDependencyIdentifier = Hex(LocateByMoreStuff(strDependencyTagclass, strDependencyFilename)).PadLeft(8, "0"c)
-                            metaInBytes(injectAmount) = Val("&H" & Mid(strDependencyIdentifier, 7, 2))
-                            metaInBytes(injectAmount + 1) = Val("&H" & Mid(strDependencyIdentifier, 5, 2))
-                            metaInBytes(injectAmount + 2) = Val("&H" & Mid(strDependencyIdentifier, 3, 2))
-                            metaInBytes(injectAmount + 3) = Val("&H" & Mid(strDependencyIdentifier, 1, 2))
+                            strDependencyIdentifier = Hex(LocateIDByClassAndPath(strDependencyTagclass, strDependencyFilename)).PadLeft(8, "0"c)
+                            metaInBytes(injectLocation) = Val("&H" & Mid(strDependencyIdentifier, 7, 2))
+                            metaInBytes(injectLocation + 1) = Val("&H" & Mid(strDependencyIdentifier, 5, 2))
+                            metaInBytes(injectLocation + 2) = Val("&H" & Mid(strDependencyIdentifier, 3, 2))
+                            metaInBytes(injectLocation + 3) = Val("&H" & Mid(strDependencyIdentifier, 1, 2))
                     End Select
                 Next
             End If
@@ -386,14 +385,14 @@ Partial Public Class MainForm
                 MsgBox("The meta being injected is bigger than the orriginal meta", MsgBoxStyle.Information, "Inject Meta")
                 success = False
             Else
-                Dim LoadByte As Byte = &H0
+                Dim zeroByte As Byte = &H0
                 BW.Seek(HaloMap.tag(tag).metaOffset, SeekOrigin.Begin)
                 BW.Write(metaInBytes, 0, metaInBytes.Length)
                 ' Zero-padding overwrites leftover bytes of the old meta. For example, 0xF0 bytes into
                 ' a 0x100 slot adds 16 zeros.
                 If metaInBytes.Length < HaloMap.tag(tag).metaSize Then
                     For index As Integer = 1 To HaloMap.tag(tag).metaSize - metaInBytes.Length
-                        BW.Write(LoadByte)
+                        BW.Write(zeroByte)
                     Next
                 End If
                 success = True
@@ -414,7 +413,7 @@ Partial Public Class MainForm
     ''' <summary>
     ''' Returns the identifier of the first tag matching class and path, or -1 when none matches.
     ''' </summary>
-    Function LocateByMoreStuff(ByVal strDependencyTagClass As String, ByVal strDependencyFilename As String) As Integer
+    Function LocateIDByClassAndPath(ByVal strDependencyTagClass As String, ByVal strDependencyFilename As String) As Integer
         For index As Integer = 1 To HaloMap.tagCount
             If HaloMap.tag(index).tagClass = strDependencyTagClass And HaloMap.tag(index).filePath = strDependencyFilename Then
                 Return HaloMap.tag(index).identifier
