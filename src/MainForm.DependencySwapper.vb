@@ -397,7 +397,8 @@ Partial Public Class MainForm
 
     Public Function SaveDependencyChanges()
         ' A class and path that no tag has are refused before anything is written.
-        If cmbSwapDependency.Text <> "Null" AndAlso LocateByClassAndPath(cmbSwapTagClass.Text, cmbSwapDependency.Text) = -1 Then
+        Dim newTag As Integer = LocateByClassAndPath(cmbSwapTagClass.Text, cmbSwapDependency.Text)
+        If cmbSwapDependency.Text <> "Null" AndAlso newTag = -1 Then
             MsgBox("No " & cmbSwapTagClass.Text & " tag has the path " & cmbSwapDependency.Text, MsgBoxStyle.Information, "Dependency/LonID Swapper")
             Exit Function
         End If
@@ -435,7 +436,7 @@ Partial Public Class MainForm
             End If
 
             If Not cmbSwapDependency.Text = "Null" Then
-                FileChanges.Write(HaloMap.tag(LocateByClassAndPath(cmbSwapTagClass.Text, cmbSwapDependency.Text)).identifier) 'Write the identifier in the place of the selected choice in the combobox
+                FileChanges.Write(HaloMap.tag(newTag).identifier) 'Write the identifier in the place of the selected choice in the combobox
                 lstDependencies.FocusedItem.Text = (cmbSwapTagClass.Text + " - " + cmbSwapDependency.Text) 'Change the actual name of the item which was changed
             Else
                 ' Write(-1) is a 4-byte Integer, so the null takes the same space as an identifier.
